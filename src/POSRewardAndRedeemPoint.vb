@@ -2206,8 +2206,9 @@ Public Class POSRewardAndRedeemPoint
         Dim dbTrans As MySqlClient.MySqlTransaction = conn.BeginTransaction(IsolationLevel.Serializable)
         Try
             RewardRedeemPointMySQL.TransferHistoryPointAndMoveRewardPointHistoryToBackup(dbUtil, conn, dbTrans, moveBeforeDate, monthDiff, currentDateText)
-
+            dbTrans.Commit()
         Catch ex As Exception
+            dbTrans.Rollback()
             resultText = ex.ToString
             Return False
         End Try
@@ -2225,8 +2226,9 @@ Public Class POSRewardAndRedeemPoint
         Dim dbTrans As MySqlClient.MySqlTransaction = conn.BeginTransaction(IsolationLevel.Serializable)
         Try
             RewardRedeemPointMySQL.ClearRewardPointHistoryBackup(dbUtil, conn, dbTrans, clearBeforeDate, currentDateText)
-
+            dbTrans.Commit()
         Catch ex As Exception
+            dbTrans.Rollback()
             resultText = ex.ToString
             Return False
         End Try

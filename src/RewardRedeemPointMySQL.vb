@@ -1067,10 +1067,10 @@ Friend Class RewardRedeemPointMySQL
     End Function
 
     Public Shared Function UpdatePreviousPointInRewardPointHistory(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal objTrans As MySqlTransaction, _
-            ByVal histID As Integer, ByVal histComID As Integer, ByVal newPreviousPoint As Decimal) As Integer
+            ByVal histID As String, ByVal histComID As Integer, ByVal newPreviousPoint As Decimal) As Integer
         Dim sqlStr As String
         sqlStr = "Update RewardPointHistory Set PreviousPoint = " & CStr(newPreviousPoint) & _
-                " Where HistoryID = " & CStr(histID) & " AND HistoryComputerID = " & CStr(histComID)
+                " Where HistoryID = '" & ReplaceSuitableStringForSQL(histID) & "' AND HistoryComputerID = " & CStr(histComID)
 
         Return dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
     End Function

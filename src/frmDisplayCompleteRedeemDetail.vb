@@ -318,14 +318,14 @@ Friend Class frmDisplayCompleteRedeemDetail
                     selRedeemTransaction.RedeemOrderList.Add(RedeemOrderDetail_Data.NewRedeemVoucherCouponDetail( _
                         CInt(dtSelectedBillDetail.Rows(i).Item("OrderDetailID")), CInt(dtSelectedBillDetail.Rows(i).Item("RedeemID")), _
                         CStr(dtSelectedBillDetail.Rows(i).Item("ProductName")), CInt(dtSelectedBillDetail.Rows(i).Item("VoucherTypeID")), _
-                        CStr(dtSelectedBillDetail.Rows(0).Item("CreateVoucherNo")), CInt(dtSelectedBillDetail.Rows(i).Item("TypeID")), _
+                        CStr(dtSelectedBillDetail.Rows(i).Item("CreateVoucherNo")), CInt(dtSelectedBillDetail.Rows(i).Item("TypeID")), _
                         dtToDate, CDec(dtSelectedBillDetail.Rows(i).Item("PointPerUnit"))))
                 Case 2
                     selRedeemTransaction.RedeemOrderList.Add(RedeemOrderDetail_Data.NewRedeemPaymentDetail( _
                         CInt(dtSelectedBillDetail.Rows(i).Item("OrderDetailID")), CInt(dtSelectedBillDetail.Rows(i).Item("RedeemID")), _
                         CStr(dtSelectedBillDetail.Rows(i).Item("ProductName")), CInt(dtSelectedBillDetail.Rows(i).Item("VoucherTypeID")), _
-                        CDec(dtSelectedBillDetail.Rows(0).Item("Amount")), CDec(dtSelectedBillDetail.Rows(i).Item("PointPerUnit")), _
-                        CDec(dtSelectedBillDetail.Rows(0).Item("PointPerPaymentAmount")), CDec(dtSelectedBillDetail.Rows(i).Item("PaymentAmount")), 0, 0))
+                        CDec(dtSelectedBillDetail.Rows(i).Item("Amount")), CDec(dtSelectedBillDetail.Rows(i).Item("PointPerUnit")), _
+                        CDec(dtSelectedBillDetail.Rows(i).Item("PointPerPaymentAmount")), CDec(dtSelectedBillDetail.Rows(i).Item("PaymentAmount")), 0, 0))
 
             End Select
 

@@ -201,7 +201,7 @@ Partial Friend Class frmRedeemPointTransaction
                                         dtRedeemSetting.Rows(currentRedeemIndex).Item("RedeemID"), _
                                         clsUtilData.POSShopID, _
                                         1, _
-                                        clsUtilData.POSCurrentDate)
+                                        pRoMiSeUtil.pRoMiSeUtil.FormatDateForMySQL(clsUtilData.POSCurrentDate))
                 clsUtilData.SetProductNameBaseOnCurrentLanguageID(clsUtilData.CurrentLangIDFor.ProductMasterLanguage, dtRedeemProduct)
                 LoadRedeemProductButton(0)
                 If dtRedeemProduct.Rows.Count = 1 Then
