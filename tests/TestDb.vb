@@ -8,6 +8,8 @@ Public Class TestDb
     Implements IDisposable
 
     Public Const Server As String = "server=127.0.0.1;port=3306;user=pos;password=pos;SslMode=None;TreatTinyAsBoolean=false;ConvertZeroDateTime=true;CharSet=utf8mb4;Allow User Variables=true"
+    ''' <summary>The test database's name: POS_TEST_DB, else posredeem_test.</summary>
+    Public Shared ReadOnly Name As String = If(Environment.GetEnvironmentVariable("POS_TEST_DB"), "posredeem_test")
     Public ReadOnly Conn As MySqlConnection
     Public ReadOnly DbUtil As New CDBUtil
 
@@ -15,9 +17,9 @@ Public Class TestDb
         System.Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         Using admin As New MySqlConnection(Server)
             admin.Open()
-            Call New MySqlCommand("DROP DATABASE IF EXISTS posredeem_test; CREATE DATABASE posredeem_test CHARACTER SET utf8mb4 COLLATE utf8mb4_general_ci", admin).ExecuteNonQuery()
+            Call New MySqlCommand("DROP DATABASE IF EXISTS " & Name & "; CREATE DATABASE " & Name & " CHARACTER SET utf8mb4 COLLATE utf8mb4_general_ci", admin).ExecuteNonQuery()
         End Using
-        Conn = New MySqlConnection(Server & ";database=posredeem_test")
+        Conn = New MySqlConnection(Server & ";database=" & Name)
         Conn.Open()
         Dim script As New MySqlScript(Conn, File.ReadAllText(Path.Combine(RepoRoot(), "db", "schema.sql")))
         script.Execute()
