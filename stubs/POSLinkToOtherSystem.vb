@@ -1,7 +1,7 @@
 ' Stands in for the POS maker's POSLinkToOtherSystem library: the link to the Loga point server and the
 ' Value Design card reader, which can't be had. It is a plain stand-in on this machine: it keeps each
-' linked member's point balance in memory (keyed by Loga uid, else pCardID; the member ID as text is the
-' uid the live-balance call looks up), adds/uses/voids points as asked and records every call in Sent.
+' linked member's point balance in memory (keyed by Loga uid, else pCardID; the live-balance call finds them in
+' the member's iNetLoga_MemberLink row), adds/uses/voids points as asked and records every call in Sent.
 ' Setting FailWithError to a text makes every Loga call fail with that text.
 Namespace POSLinkToOtherSystem
 
@@ -21,8 +21,10 @@ Namespace POSLinkToOtherSystem
                     frm.FormBorderStyle = FormBorderStyle.FixedDialog
                     frm.StartPosition = FormStartPosition.CenterScreen
                     frm.ClientSize = New System.Drawing.Size(360, 120)
+                    lbl.Name = "lblMessage"
                     lbl.Text = "Value Design card reader is not connected"
                     lbl.SetBounds(12, 20, 336, 30)
+                    btn.Name = "btnOK"
                     btn.Text = "OK"
                     btn.DialogResult = DialogResult.OK
                     btn.SetBounds(140, 70, 80, 30)
@@ -56,9 +58,13 @@ Namespace POSLinkToOtherSystem
             Return True
         End Function
 
+        ' The member's link row (iNetLoga_MemberLink, read through the loaders' connection) names its Loga uid / card id.
         Public Function iNetLoga_RetreiveCurrentRewardPoint(ByVal memberID As Integer, ByRef point As Decimal, ByRef errorText As String) As Boolean
+            Dim link As DataTable = FrontCenterObjectLib.UiSupport.Query(FrontUtil.clsUtilData.UtilConn, "SELECT IFNULL(Loga_UID, '') AS Loga_UID, IFNULL(Loga_PCardID, '') AS Loga_PCardID FROM iNetLoga_MemberLink WHERE MemberID = @p0", memberID)
+            Dim uid As String = If(link.Rows.Count = 0, "", CStr(link.Rows(0)("Loga_UID")))
+            Dim cardID As String = If(link.Rows.Count = 0, "", CStr(link.Rows(0)("Loga_PCardID")))
             Dim key As String = ""
-            If Not Accept("RetreiveCurrentRewardPoint", CStr(memberID), "", 0, "", key, errorText) Then Return False
+            If Not Accept("RetreiveCurrentRewardPoint", uid, cardID, 0, "", key, errorText) Then Return False
             point = Balances(key)
             Return True
         End Function

@@ -266,7 +266,8 @@ Namespace POSTypeClass
     End Enum
 
     Public Enum enumTransactionStatus As Integer
-        Active = 1
+        ' A redeem payment or discount still in force on the open bill: the held status (9) it keeps until the bill is finalized.
+        Active = 9
         Close = 2
         VoidFromSystem = 12
     End Enum
