@@ -117,19 +117,22 @@ Namespace FrontCenterObjectLib
             End Try
         End Function
 
-        ' With a head office database: read the member there and upsert it into the local Members table.
-        ' Without one: the local lookup. False when not found or the head office can't be reached.
+        ' With a head office database: read the member and its point summary there and upsert them into the local
+        ' Members and RewardPointSummary tables. Without one: the local lookup. False when not found or the head
+        ' office can't be reached.
         Public Shared Function GetMemberFromHqSetMemberLocal(ByVal conn As MySqlConnection, ByVal dbUtil As CDBUtil, ByVal shopID As Integer, ByVal memberCode As String, ByVal memberInfo As clsMemberInfo) As Boolean
             Dim hq As String = UiSupport.HQConnectionString()
             If hq = "" Then Return GetMemberInfoFromMemberCode(conn, dbUtil, memberCode, memberInfo)
             Try
-                Dim dt As DataTable
+                Dim dt, points As DataTable
                 Using hqConn As New MySqlConnection(hq)
                     hqConn.Open()
                     dt = UiSupport.Query(hqConn, "SELECT * FROM Members WHERE MemberCode = @p0 ORDER BY MemberID LIMIT 1", Trim(memberCode))
+                    points = UiSupport.Query(hqConn, "SELECT s.* FROM RewardPointSummary s INNER JOIN Members m ON m.MemberID = s.MemberID WHERE m.MemberCode = @p0 ORDER BY m.MemberID LIMIT 1", Trim(memberCode))
                 End Using
                 If dt.Rows.Count = 0 Then Return False
                 CopyRowToLocal(conn, "Members", dt.Rows(0))
+                If points.Rows.Count > 0 Then CopyRowToLocal(conn, "RewardPointSummary", points.Rows(0))
                 FillMember(dt.Rows(0), memberInfo)
                 Return True
             Catch ex As Exception

@@ -91,9 +91,7 @@ Public Class OutsideSystemsTests
         ' Taking back a points payment (redeem bill 11 paid 40 points on bill 5) sends its void rows (type 4).
         AddMember(7, "M007")
         db.Exec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (7, 60, NOW())")
-        db.Exec("INSERT INTO RedeemPointOrderTransaction (TransactionID, ComputerID, TransactionStatusID, RedeemDate, ShopID, MemberID, TotalRedeemPoint, IsForPayment, PayForTransactionID, PayForComputerID) " &
-                "VALUES (11, 1, 9, CURDATE(), 1, 7, 40, 1, 5, 1)")
-        AddHistory("H11", 11, 3, 7, -40)
+        AddHeldPayment(11, 5, 7, 40)
         Assert.True(POSRewardAndRedeemPoint.DeletePaymentByRedeemFromList(db.DbUtil, db.Conn, bill, 11, 1, 1, Date.Today, 1))
         Assert.Equal(40D, CDec(HqValue("SELECT TotalPoint FROM RewardPointHistory WHERE TransactionID = 11 AND PointType = 4 AND MemberID = 7")))
         Assert.Equal(100D, LocalPoint(7))
@@ -120,7 +118,7 @@ Public Class OutsideSystemsTests
     <Fact>
     Public Sub HeadOfficeDownLeavesLocalDataAndAsksTheDataSenderToResend()
         Shop("HasRedeemFeature = 2, MemberPromotionPackageFeature = 2")
-        CallWebservice.HQConnectionString = TestDb.Server.Replace("port=3306", "port=1") & ";Connection Timeout=2"
+        CallWebservice.HQConnectionString = HeadOfficeDown
         AddMember(7, "M007")
         db.Exec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (7, 120, NOW())")
         Assert.False(POSRewardAndRedeemPoint.ProcessAfterVoidTrasaction(db.DbUtil, db.Conn))
@@ -160,9 +158,7 @@ Public Class OutsideSystemsTests
         Assert.Equal(120D, LocalPoint(7))
 
         ' Receipt stamping: the held points payment (redeem bill 11, 40 points) on bill 5 is used at Loga.
-        db.Exec("INSERT INTO RedeemPointOrderTransaction (TransactionID, ComputerID, TransactionStatusID, RedeemDate, ShopID, MemberID, TotalRedeemPoint, IsForPayment, PayForTransactionID, PayForComputerID) " &
-                "VALUES (11, 1, 9, CURDATE(), 1, 7, 40, 1, 5, 1)")
-        AddHistory("H11", 11, 3, 7, -40)
+        AddHeldPayment(11, 5, 7, 40)
         Dim trans As MySqlTransaction = db.Conn.BeginTransaction()
         POSRewardAndRedeemPoint.SetTransactionReceiptNoForDiscountOrPaymentByRedeem(db.DbUtil, db.Conn, trans, 5, 1, Date.Today, "R5", 1)
         trans.Commit()
@@ -182,6 +178,25 @@ Public Class OutsideSystemsTests
     End Sub
 
     <Fact>
+    Public Sub WebServiceVoucherRedeemIsSavedLocallyAndUsedAtLoga()
+        Shop("HasRedeemFeature = 2, HasiNetLogaFeature = 1")
+        LinkLoga(7, 250)
+        db.Exec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (7, 200, NOW())")
+        db.Exec("INSERT INTO VoucherDetail (VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader) VALUES (20, 1, 'Gift', 'GV')")
+        db.Exec("INSERT INTO RedeemPointSetting (RedeemID, RedeemTypeID, RedeemName, CouponVoucherTypeID, RedeemFromDate, RedeemPoint) VALUES (2, 2, 'Gift voucher', 20, CURDATE(), 50)")
+        Dim expiry As Date() = Nothing, numbers As String() = Nothing, text As String = Nothing
+        Dim used, left As Decimal
+        Assert.True(POSRewardAndRedeemPoint.RedeemAndCreateListOfVoucherCouponNumberFromWebService(db.DbUtil, db.Conn, 1, 7, 1, 20, Date.Today, 2, expiry, numbers, used, left, text))
+        Assert.Equal({"GV001000001", "GV001000002"}, numbers)
+        Assert.Equal(100D, used)
+        Assert.Equal(100D, LocalPoint(7))
+        ' The balance handed back is the one Loga keeps.
+        Assert.Equal(150D, left)
+        Dim receiptNo As String = CStr(db.Value("SELECT ReceiptNumber FROM RewardPointHistory WHERE PointType = 3 AND MemberID = 7"))
+        Assert.Equal({"Redeem_UsePoint|U7|PC7|-100|" & receiptNo}, clsUtilData.POSLink2OtherSystem.Sent.Select(Function(line) line.Replace(".0000", "")).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub LogaDownRefusesTheVoidAndLeavesTheEarnWithoutItsTid()
         Shop("HasiNetLogaFeature = 1")
         LinkLoga(7, 100)
@@ -197,6 +212,152 @@ Public Class OutsideSystemsTests
         Assert.False(POSRewardAndRedeemPoint.CheckCanVoidTransaction(db.DbUtil, db.Conn, 5, 1))
         answer.Join()
         Assert.Equal({"Loga server is down"}, messages)
+    End Sub
+
+    <Fact>
+    Public Sub PayByPointsFindsTheMemberAtHeadOfficeAndSendsTheRedeemThere()
+        Shop("HasRedeemFeature = 2, SearchMemberOnline = 1")
+        HqExec("INSERT INTO Members (MemberID, MemberCode, MemberFirstName, MemberLastName) VALUES (8, 'HQ008', 'Head', 'Office')")
+        HqExec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (8, 300, NOW())")
+        Dim payments As New List(Of POSTypeClass.PaymentDetail_Data)
+        ' The member (and the 300 points head office gives) is found at head office; by the time the cashier submits,
+        ' head office has 250 left, and that is the balance the payment takes its 100 points from.
+        Assert.True(PayByPoints(OpenBill(6, 0), 100, "HQ008", payments, Sub() HqExec("UPDATE RewardPointSummary SET TotalPoint = 250")))
+        Assert.Equal("Head", db.Value("SELECT MemberFirstName FROM Members WHERE MemberID = 8"))
+        Assert.Equal(8, payments.Single().RedeemMemberID)
+        Assert.Equal(10D, payments.Single().PayPrice)
+        Assert.Equal(150D, LocalPoint(8))
+        Dim sent As DataRow = HqTable("SELECT PreviousPoint, TotalPoint FROM RewardPointHistory WHERE PointType = 3 AND MemberID = 8").Rows(0)
+        Assert.Equal({250D, -100D}, {CDec(sent("PreviousPoint")), CDec(sent("TotalPoint"))})
+        Assert.Empty(port.Take(0))
+    End Sub
+
+    <Fact>
+    Public Sub PrepaidCardIsLookedUpAtHeadOfficeAndItsNewAmountSentBack()
+        Shop("PrepaidFeatureType = 2")
+        HqExec("INSERT INTO PrepaidCardInfo (CardID, ProductLevelID, CardNo, CurrentAmountMoney) VALUES (3, 1, 'C003', 75)")
+        Dim hqAddress As String = CallWebservice.HQConnectionString
+        Dim shown As New List(Of String)
+        Dim clerk As Thread = UiDriver.OnForm(Function(f) f.GetType().Name = "frmAdjustPrepaidAmount",
+                                              Sub(f)
+                                                  UiDriver.Click(f, "cmdKeyPadTwo")
+                                                  UiDriver.Click(f, "cmdKeyPadFive")
+                                                  UiDriver.Find(Of TextBox)(f, "txtNote").Text = "Top up at the desk"
+                                                  UiDriver.Click(f, "xcmdSubmit")
+                                              End Sub)
+        Dim cashier As Thread = UiDriver.OnForm(Function(f) f.GetType().Name = "frmPrepaidInfo",
+                                                Sub(f)
+                                                    Dim cardNo As TextBox = UiDriver.Find(Of TextBox)(f, "txtPrepaidCardNo")
+                                                    CallWebservice.HQConnectionString = HeadOfficeDown
+                                                    cardNo.Text = "C003"
+                                                    PressEnter(cardNo)
+                                                    shown.Add(UiDriver.Find(Of Label)(f, "lblFooter").Text)
+                                                    CallWebservice.HQConnectionString = hqAddress
+                                                    PressEnter(cardNo)
+                                                    shown.Add(UiDriver.Find(Of Control)(f, "txtCurrentPrepaidAmount").Text)
+                                                    UiDriver.Click(f, "xcmdEditPrepaidAmount")
+                                                    shown.Add(UiDriver.Find(Of Control)(f, "txtCurrentPrepaidAmount").Text)
+                                                    UiDriver.Click(f, "cmdCancel")
+                                                End Sub)
+        POSRewardAndRedeemPoint.Prepaid_ManagePrepaidInfo(db.DbUtil, db.Conn)
+        cashier.Join()
+        clerk.Join()
+        Assert.Equal({"!!ไม่สามารถติดต่อกับสำนักงานใหญ่ได้ !!", "75.00", "100.00"}, shown)
+        Assert.Equal(100D, CDec(db.Value("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 3")))
+        Assert.Equal(100D, CDec(HqValue("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 3")))
+        Assert.Equal(25D, CDec(HqValue("SELECT Amount FROM PrepaidCardHistory WHERE CardID = 3 AND PrepaidType = 5")))
+    End Sub
+
+    <Fact>
+    Public Sub ValueDesignBalanceCheckOpensFromThePrepaidMenu()
+        ' Value Design alone: the prepaid menu goes straight to the card reader's balance screen.
+        Shop("HasPrepaidCardFeature = 0, HasValueDesignCashCardFeature = 1")
+        Dim reader As Thread = UiDriver.OnForm(Function(f) f.Text = "Value Design", Sub(f) UiDriver.Click(f, "btnOK"))
+        POSRewardAndRedeemPoint.Prepaid_ManagePrepaidInfo(db.DbUtil, db.Conn)
+        reader.Join()
+        ' With prepaid cards too, the option menu offers it.
+        Shop("HasPrepaidCardFeature = 1, HasValueDesignCashCardFeature = 1")
+        reader = UiDriver.OnForm(Function(f) f.Text = "Value Design", Sub(f) UiDriver.Click(f, "btnOK"))
+        Dim cashier As Thread = UiDriver.OnForm(Function(f) f.GetType().Name = "frmManagePrepaidOption",
+                                                Sub(f)
+                                                    UiDriver.Click(f, "xcmdValueDesignCheckBalance")
+                                                    UiDriver.Click(f, "xcmdCancel")
+                                                End Sub)
+        POSRewardAndRedeemPoint.Prepaid_ManagePrepaidInfo(db.DbUtil, db.Conn)
+        cashier.Join()
+        reader.Join()
+        Assert.Equal({"ValueDesign_CheckBalance", "ValueDesign_CheckBalance"}, clsUtilData.POSLink2OtherSystem.Sent)
+    End Sub
+
+    <Fact>
+    Public Sub PontaTakesThePointsPaymentAndVoidsItByItsReference()
+        Shop("ThirdPartyRewardSystem = 1")
+        Dim bill As POSTypeClass.Data_TransactionDetail = OpenBill(5, 7, "PONTA7")
+        Assert.True(PayByPoints(bill, 100))
+        Dim sent As ClassLibPonta.PontaRedemption = ClassLibPonta.ClassLibPonta.Redemptions.Single()
+        Assert.Equal({"PONTA7", "300", "100", "1"}, {sent.CardNo, sent.PayPrice, sent.RedeemPoint, sent.ItemCount})
+        Dim receiptNo As String = sent.ReceiptNo
+        Assert.NotEqual("", receiptNo)
+        Assert.Equal("PONTA7|" & receiptNo & "|" & sent.LastTxnRefNo, db.Value("SELECT RedeemNote FROM RedeemPointOrderTransaction WHERE PayForTransactionID = 5"))
+        Assert.Equal(400D, LocalPoint(7))
+
+        Assert.True(POSRewardAndRedeemPoint.Ponta_VoidPaymentByRedeem(db.DbUtil, db.Conn, 5, 1, 1))
+        Assert.True(sent.Voided)
+        ' Ponta knows no live redemption by that reference any more: its error is shown and the void refused.
+        Dim answer As Thread = AnswerMessage()
+        Assert.False(POSRewardAndRedeemPoint.Ponta_VoidPaymentByRedeem(db.DbUtil, db.Conn, 5, 1, 1))
+        answer.Join()
+        Assert.Equal({"Unknown Ponta reference: " & sent.LastTxnRefNo}, messages)
+    End Sub
+
+    <Fact>
+    Public Sub PontaRefusingThePaymentTakesTheRedeemBack()
+        Shop("ThirdPartyRewardSystem = 1")
+        ClassLibPonta.ClassLibPonta.FailWithErrorCode = "E99"
+        Dim bill As POSTypeClass.Data_TransactionDetail = OpenBill(5, 7, "PONTA7")
+        Dim answer As Thread = AnswerMessage()
+        Assert.False(PayByPoints(bill, 100))
+        answer.Join()
+        Assert.Equal({"Ponta server refused the redemption"}, messages)
+        Assert.Empty(ClassLibPonta.ClassLibPonta.Redemptions)
+        Assert.Equal(3, CInt(db.Value("SELECT TransactionStatusID FROM RedeemPointOrderTransaction WHERE PayForTransactionID = -5")))
+        Assert.Equal(500D, LocalPoint(7))
+        Assert.Contains("ErrorCode = E99", CStr(db.Value("SELECT GROUP_CONCAT(ErrorText) FROM ErrorLog")))
+    End Sub
+
+    <Fact>
+    Public Sub EndOfDayClosesHeldPontaPaymentsAndSendsOtherVoidedPointsToHeadOffice()
+        Shop("HasRedeemFeature = 2, ThirdPartyRewardSystem = 1")
+        AddMember(7, "M007")
+        db.Exec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (7, 60, NOW())")
+        AddHeldPayment(11, 5, 7, 40)
+        POSRewardAndRedeemPoint.VoidHoldPaymentByRedeemWhenEndDay(db.DbUtil, db.Conn, Date.Today, 1, 1, 1)
+        Assert.Equal(2, CInt(db.Value("SELECT TransactionStatusID FROM RedeemPointOrderTransaction WHERE TransactionID = 11")))
+        Assert.Equal(60D, LocalPoint(7))
+        Assert.Equal(0L, CLng(HqValue("SELECT COUNT(*) FROM RewardPointSummary")))
+        Assert.Equal({"2|0|0"}, port.Take(1))
+
+        Shop("ThirdPartyRewardSystem = 0")
+        AddHeldPayment(12, 6, 7, 40)
+        POSRewardAndRedeemPoint.VoidHoldPaymentByRedeemWhenEndDay(db.DbUtil, db.Conn, Date.Today, 1, 1, 1)
+        Assert.Equal(3, CInt(db.Value("SELECT TransactionStatusID FROM RedeemPointOrderTransaction WHERE TransactionID = 12")))
+        Assert.Equal(100D, LocalPoint(7))
+        Assert.Equal(100D, HqPoint(7))
+        Assert.Equal({"2|0|0"}, port.Take(1))
+    End Sub
+
+    <Fact>
+    Public Sub PontaCardEarnsOnlyUpToItsDailyLimit()
+        Shop("ThirdPartyRewardSystem = 1")
+        db.Exec("UPDATE ProgramProperty SET PropertyTextValue = '1' WHERE PropertyID = 116")
+        db.LoadSettings()
+        AddMember(7, "M007")
+        AddEarnRule()
+        ' Card PONTA7 already earned today on closed bill 4.
+        db.Exec("INSERT INTO OrderTransaction (TransactionID, ComputerID, SaleDate, ShopID, ReferenceNo) VALUES (4, 1, CURDATE(), 1, 'PONTA7')")
+        AddHistory("H4", 4, 1, 7, 20)
+        Assert.Equal(0D, Earn(5, 7, 2, "R5", "PONTA7"))
+        Assert.Equal(20D, Earn(6, 7, 2, "R6", "PONTA8"))
     End Sub
 
 #Region "Helpers"
@@ -245,12 +406,83 @@ Public Class OutsideSystemsTests
         Return earned
     End Function
 
+    ''' <summary>Member memberID with 500 points, pay by points for shop 1 (10 points = 1) and open bill transID (one line, 300) of that member.</summary>
+    Private Function OpenBill(ByVal transID As Integer, ByVal memberID As Integer, ByVal memberCode As String) As POSTypeClass.Data_TransactionDetail
+        AddMember(memberID, memberCode)
+        db.Exec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (" & memberID & ", 500, NOW())")
+        Return OpenBill(transID, memberID)
+    End Function
+
+    ''' <summary>Pay by points for shop 1 (10 points = 1) and open bill transID (one line, 300) of memberID (0 = none).</summary>
+    Private Function OpenBill(ByVal transID As Integer, ByVal memberID As Integer) As POSTypeClass.Data_TransactionDetail
+        db.Exec("INSERT INTO RedeemPointSetting (RedeemID, RedeemTypeID, RedeemName, RedeemFromDate, RedeemPoint, PerPaymentAmount) VALUES (1, 3, 'Pay by points', CURDATE() - INTERVAL 1 DAY, 10, 1)")
+        db.Exec("INSERT INTO RedeemPointShopLink (RedeemID, ShopID) VALUES (1, 1)")
+        db.Exec("INSERT INTO OrderTransactionFront (TransactionID, ComputerID, SaleDate, ShopID, MemberDiscountID) VALUES (" & transID & ", 1, CURDATE(), 1, " & memberID & ")")
+        Dim bill As New POSTypeClass.Data_TransactionDetail With {.TransactionID = transID, .ComputerID = 1, .SaleDate = Date.Today}
+        bill.OrderList.Add(New POSTypeClass.Data_OrderDetail With {.iProductID = 101, .fAmount = 1})
+        bill.TransactionSummary.fTotalRetailPrice = 300
+        bill.TransactionSummary.fGrandTotalPrice = 300
+        bill.TransactionSummary.fTotalProductAmount = 1
+        bill.TransactionDiscountDetail.MemberDiscountID = memberID
+        Return bill
+    End Function
+
+    ''' <summary>
+    ''' Pay by points on bill as the host calls it: the cashier keys the member code (when given) and the points
+    ''' and submits (beforeSubmit runs just before), and closes the form if it stays open. Returns the host's answer; the
+    ''' payment line goes to payments.
+    ''' </summary>
+    Private Function PayByPoints(ByVal bill As POSTypeClass.Data_TransactionDetail, ByVal points As Integer, Optional ByVal memberCode As String = Nothing,
+                                 Optional ByVal payments As List(Of POSTypeClass.PaymentDetail_Data) = Nothing, Optional ByVal beforeSubmit As Action = Nothing) As Boolean
+        payments = If(payments, New List(Of POSTypeClass.PaymentDetail_Data))
+        Dim index As Integer
+        Dim cashier As Thread = UiDriver.OnForm(Function(f) f.GetType().Name = "frmPayByRedeem",
+                                                Sub(f)
+                                                    If memberCode IsNot Nothing Then
+                                                        UiDriver.Find(Of TextBox)(f, "txtMemberCode").Text = memberCode
+                                                        UiDriver.Click(f, "cmdKeyPadOk")
+                                                    End If
+                                                    UiDriver.Find(Of TextBox)(f, "txtRedeemPoint").Focus()
+                                                    UiDriver.Find(Of TextBox)(f, "txtRedeemPoint").Text = CStr(points)
+                                                    UiDriver.Click(f, "cmdKeyPadOk")
+                                                    If beforeSubmit IsNot Nothing Then beforeSubmit()
+                                                    UiDriver.Click(f, "xcmdSubmitPayment")
+                                                    If f.Visible Then UiDriver.Click(f, "xcmdClose")
+                                                End Sub)
+        Dim paid As Boolean = POSRewardAndRedeemPoint.PayByRedeemPoint(db.DbUtil, db.Conn, bill, payments, db.Table("SELECT * FROM PayType WHERE PayTypeID = 10"), 0, 300, index)
+        cashier.Join()
+        Return paid
+    End Function
+
+    ''' <summary>Redeem bill transID holding a points payment on open bill payForID, with its history row.</summary>
+    Private Sub AddHeldPayment(ByVal transID As Integer, ByVal payForID As Integer, ByVal memberID As Integer, ByVal points As Decimal)
+        db.Exec("INSERT INTO RedeemPointOrderTransaction (TransactionID, ComputerID, TransactionStatusID, RedeemDate, ShopID, MemberID, TotalRedeemPoint, IsForPayment, PayForTransactionID, PayForComputerID) " &
+                "VALUES (" & transID & ", 1, 9, CURDATE(), 1, " & memberID & ", " & points & ", 1, " & payForID & ", 1)")
+        AddHistory("H" & transID, transID, 3, memberID, -points)
+    End Sub
+
+    ''' <summary>A head office address where nothing answers.</summary>
+    Private Shared ReadOnly HeadOfficeDown As String = TestDb.Server.Replace("port=3306", "port=1") & ";Connection Timeout=2"
+
+    ''' <summary>The cashier presses Enter in box.</summary>
+    Private Shared Sub PressEnter(ByVal box As TextBox)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyPressEventArgs(ChrW(Keys.Enter))})
+    End Sub
+
     Private Sub HqExec(ByVal sql As String)
         Call New MySqlCommand(sql, hq).ExecuteNonQuery()
     End Sub
 
     Private Function HqValue(ByVal sql As String) As Object
         Return New MySqlCommand(sql, hq).ExecuteScalar()
+    End Function
+
+    Private Function HqTable(ByVal sql As String) As DataTable
+        Dim dt As New DataTable
+        Using adapter As New MySqlDataAdapter(sql, hq)
+            adapter.Fill(dt)
+        End Using
+        Return dt
     End Function
 
     Private Function HqPoint(ByVal memberID As Integer) As Decimal
