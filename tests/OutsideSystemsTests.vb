@@ -18,6 +18,15 @@ Public Class OutsideSystemsTests
     Private ReadOnly hq As MySqlConnection
     Private ReadOnly port As New PortListener
     Private ReadOnly messages As New List(Of String)
+    ''' <summary>Turns a dialog nobody answers into a failure instead of a hang: from 60 s on every open form is closed.</summary>
+    Private ReadOnly watchdog As New Timer(Sub(state)
+                                               Try
+                                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                       f.BeginInvoke(New Action(AddressOf f.Close))
+                                                   Next
+                                               Catch ex As Exception
+                                               End Try
+                                           End Sub, Nothing, 60000, 2000)
 
     Public Sub New()
         Dim hqName As String = TestDb.Name.Replace("_test", "") & "_hq"
@@ -37,6 +46,7 @@ Public Class OutsideSystemsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         CallWebservice.HQConnectionString = Nothing
+        watchdog.Dispose()
         port.Dispose()
         hq.Dispose()
         db.Dispose()
@@ -498,7 +508,7 @@ Public Class OutsideSystemsTests
         Return UiDriver.OnForm(Function(f) f.GetType().Name = "MessageForm",
                                Sub(f)
                                    messages.Add(UiDriver.Find(Of Label)(f, "lblMessage").Text)
-                                   UiDriver.Click(f, If(f.Controls.Find("btnOK", True).Length > 0, "btnOK", "btnYes"))
+                                   UiDriver.Click(f, "btnOK")
                                End Sub)
     End Function
 
@@ -533,7 +543,7 @@ Public Class OutsideSystemsTests
             Dim deadline As Date = Date.Now.AddMilliseconds(If(count = 0, 300, 3000))
             Do
                 SyncLock lines
-                    If lines.Count >= count AndAlso (count > 0 OrElse Date.Now >= deadline) OrElse Date.Now >= deadline Then
+                    If (count > 0 AndAlso lines.Count >= count) OrElse Date.Now >= deadline Then
                         Dim result As String() = lines.ToArray()
                         lines.Clear()
                         Return result
