@@ -1680,7 +1680,9 @@ Friend Class RewardRedeemPointMySQL
         dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
 
         sqlStr = "Drop Table If Exists TransferRewardPointMaxDate;"
+        dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
         sqlStr = "Drop Table If Exists TransferRewardPoint;"
+        dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
 
 
         Return Nothing
