@@ -1531,10 +1531,10 @@ Friend Class RewardRedeemPointMySQL
         ' rows 100 and 20, which are summed to 120 below.
         sqlStr = "Insert INTO TransferRewardPoint(MemberID, TotalPoint) Select rh.MemberID, rh.TotalPoint From RewardPointHistory rh, TransferRewardPointMaxDate rp " & _
                  "Where rh.PointType = " & CStr(PointType.Transfer) & " AND rh.MemberID = rp.MemberID AND  rh.PointDate = rp.MaxTransferDate " & _
-                 " UNION Select rh.MemberID, Sum(rh.TotalPoint) as TotalPoint From RewardPointHistory rh, TransferRewardPointMaxDate rp " & _
+                 " UNION ALL Select rh.MemberID, Sum(rh.TotalPoint) as TotalPoint From RewardPointHistory rh, TransferRewardPointMaxDate rp " & _
                  "Where rh.PointType <> " & CStr(PointType.Transfer) & " AND rh.MemberID = rp.MemberID AND  rh.PointDate >= rp.MaxTransferDate AND rh.PointDate < " & moveBeforeDateStr & _
                  " Group By rh.MemberID "
-        sqlStr = sqlStr & " UNION Select rh.MemberID, Sum(rh.TotalPoint) as TotalPoint From RewardPointHistory rh LEFT OUTER JOIN TransferRewardPointMaxDate rp ON " & _
+        sqlStr = sqlStr & " UNION ALL Select rh.MemberID, Sum(rh.TotalPoint) as TotalPoint From RewardPointHistory rh LEFT OUTER JOIN TransferRewardPointMaxDate rp ON " & _
             " rh.MemberID = rp.MemberID Where rp.MemberID is NULL AND rh.PointDate < " & moveBeforeDateStr & " Group By rh.MemberID "
         dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
 
