@@ -1680,9 +1680,7 @@ Friend Class RewardRedeemPointMySQL
         dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
 
         sqlStr = "Drop Table If Exists TransferRewardPointMaxDate;"
-        dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
         sqlStr = "Drop Table If Exists TransferRewardPoint;"
-        dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
 
 
         Return Nothing
