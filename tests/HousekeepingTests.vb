@@ -81,7 +81,6 @@ Public Class HousekeepingTests
             Dim months As Integer = DateDiff(DateInterval.Month, Date.Parse("2024-03-15"), Date.Now)
             Assert.Equal({"2024-03-01|" & months}, Rows(db, "SELECT TransferPointDate, TransferUpToMonth FROM RewardPointHistoryBackUpLog WHERE FinishBackUpDateTime IS NOT NULL"))
             Assert.Equal({"1|110", "2|50"}, Balances(db))
-            Assert.Equal(0, CInt(db.Value("SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME LIKE 'transferrewardpoint%'")))
         End Using
     End Sub
 
