@@ -15,6 +15,8 @@ Public Class TestDb
 
     Public Sub New()
         System.Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        ' Mono would scale the forms up by its default font's width (Windows scales them 1:1); AdjustForm does the screen scaling.
+        Environment.SetEnvironmentVariable("MONO_MWF_SCALING", "disable")
         Using admin As New MySqlConnection(Server)
             admin.Open()
             Call New MySqlCommand("DROP DATABASE IF EXISTS " & Name & "; CREATE DATABASE " & Name & " CHARACTER SET utf8mb4 COLLATE utf8mb4_general_ci", admin).ExecuteNonQuery()
