@@ -38,14 +38,13 @@ Public Class OutsideSystemsTests
         hq = New MySqlConnection(CallWebservice.HQConnectionString)
         hq.Open()
         Call New MySqlScript(hq, File.ReadAllText(Path.Combine(TestDb.RepoRoot(), "stubs", "hq-schema.sql"))).Execute()
-        ClassLibPonta.ClassLibPonta.Redemptions.Clear()
-        ClassLibPonta.ClassLibPonta.FailWithErrorCode = ""
-        clsUtilData.POSLink2OtherSystem = New POSLinkToOtherSystem.clsLinkToOtherSystem
+        ResetPontaAndLoga()
         db.LoadSettings()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        CallWebservice.HQConnectionString = Nothing
+        CallWebservice.HQConnectionString = Environment.GetEnvironmentVariable("POS_HQ_CONNECTION")
+        ResetPontaAndLoga()
         watchdog.Dispose()
         port.Dispose()
         hq.Dispose()
@@ -371,6 +370,13 @@ Public Class OutsideSystemsTests
     End Sub
 
 #Region "Helpers"
+
+    ''' <summary>Empties the Ponta and Loga stand-ins and clears their failure settings.</summary>
+    Private Shared Sub ResetPontaAndLoga()
+        ClassLibPonta.ClassLibPonta.Redemptions.Clear()
+        ClassLibPonta.ClassLibPonta.FailWithErrorCode = ""
+        clsUtilData.POSLink2OtherSystem = New POSLinkToOtherSystem.clsLinkToOtherSystem
+    End Sub
 
     ''' <summary>Sets ShopProperty columns of shop 1 and reloads the settings as the host does.</summary>
     Private Sub Shop(ByVal assignments As String)
