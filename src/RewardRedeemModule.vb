@@ -124,9 +124,9 @@ Module RewardRedeemModule
                 ' Writes a type 5 row that brings the balance back to zero. Example: current -10
                 ' with change +10.
                 InsertRewardPointHistoryIntoDatabase(dbUtil, conn, dbTrans, dtPointHistoryField, insertFromComID, transactionID, computerID, 5, CInt(dtRewardHistory.Rows(0)("ShopID")), shopCode, shopName, clsUtilData.POSBrandID, CStr(dtRewardHistory.Rows(0)("ReceiptNumber")), 0, 0, totalPoint, -totalPoint, voidDate, memID, voidStaffID, insertDateTime, "Adjust Void Reward Point To Zero")
-                ' Once the reset row is written, totalDeductPoint is cleared, so the summary
-                ' update below passes a change of zero.
-                totalDeductPoint = 0
+                ' The reset row's change is taken off the deduction, so the summary update below
+                ' brings the balance to zero as the history does.
+                totalDeductPoint += totalPoint
                 totalPoint = 0
             End If
         End If

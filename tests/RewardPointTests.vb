@@ -418,6 +418,16 @@ Public Class RewardPointTests
         db.Exec("INSERT INTO RedeemPointOrderTransaction (TransactionID, ComputerID, MemberID, TotalRedeemPoint, IsForPayment, PayForTransactionID, PayForComputerID, RedeemDate) " &
                 "VALUES (1, 2, 1, 5, 1, 1, 1, '2024-03-14')")
         Assert.True(POSRewardAndRedeemPoint.CheckCanVoidTransaction(db.DbUtil, db.Conn, 1, 1))
+
+        ' Property 107 = 2: the void that goes below zero is reset to zero, in history and summary.
+        db.Exec("UPDATE ProgramProperty SET PropertyValue = 2 WHERE PropertyID = 107")
+        db.LoadSettings()
+        Using tx As MySqlTransaction = db.Conn.BeginTransaction()
+            POSRewardAndRedeemPoint.InsertVoidTransactionRewardPoint(db.DbUtil, db.Conn, tx, 1, 1, 1, SaleDay, Stamp, 1)
+            tx.Commit()
+        End Using
+        Assert.Equal(0D, POSRewardAndRedeemPoint.MemberTotalRewardPoint(db.DbUtil, db.Conn, 1))
+        Assert.Equal(2D, CDec(db.Value("SELECT TotalPoint FROM RewardPointHistory WHERE PointType = 5")))
     End Sub
 
 End Class
