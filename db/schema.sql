@@ -288,6 +288,7 @@ CREATE TABLE VoucherDetail (
   VoucherTypeName VARCHAR(200) NOT NULL DEFAULT '',
   VoucherHeader VARCHAR(50) NOT NULL DEFAULT '',
   ReuseCoupon INT NOT NULL DEFAULT 0,
+  ExpireDateAfterCreate INT NOT NULL DEFAULT 0,
   Activated INT NOT NULL DEFAULT 1,
   Deleted INT NOT NULL DEFAULT 0,
   PRIMARY KEY (VoucherTypeID)
