@@ -20,6 +20,7 @@ if [ ! -d "$DATA/mysql" ]; then
   mariadb-install-db --defaults-file="$CNF" --auth-root-authentication-method=socket >/dev/null
 fi
 if ! mariadb-admin --socket=/run/mysqld/posredeem.sock ping >/dev/null 2>&1; then
+  service mariadb stop >/dev/null 2>&1 || true   # Debian's own server would hold the port
   (mariadbd --defaults-file="$CNF" >/tmp/posredeem-mariadb.log 2>&1 &)
   for i in $(seq 1 60); do
     mariadb-admin --socket=/run/mysqld/posredeem.sock ping >/dev/null 2>&1 && break
