@@ -27,27 +27,11 @@ Namespace FrontCenterObjectLib
     ' SQL with parameters and dialog layout shared by this file and POSAuthorizeAndMessageModule.vb.
     Friend NotInheritable Class UiSupport
         Friend Shared Function Query(ByVal conn As MySqlConnection, ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
-            Dim dt As New DataTable
-            Using cmd As MySqlCommand = NewCommand(conn, sql, values)
-                Using da As New MySqlDataAdapter(cmd)
-                    da.Fill(dt)
-                End Using
-            End Using
-            Return dt
+            Return POSDBSQLFront.ParamSQL.List(conn, Nothing, sql, values)
         End Function
 
         Friend Shared Function Exec(ByVal conn As MySqlConnection, ByVal sql As String, ByVal ParamArray values() As Object) As Integer
-            Using cmd As MySqlCommand = NewCommand(conn, sql, values)
-                Return cmd.ExecuteNonQuery()
-            End Using
-        End Function
-
-        Private Shared Function NewCommand(ByVal conn As MySqlConnection, ByVal sql As String, ByVal values() As Object) As MySqlCommand
-            Dim cmd As New MySqlCommand(sql, conn)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
-            Next
-            Return cmd
+            Return POSDBSQLFront.ParamSQL.Execute(conn, Nothing, sql, values)
         End Function
 
         Friend Shared Function Text(ByVal value As Object) As String
