@@ -24,14 +24,6 @@ Public Class DialogTests
                                                    End Sub)
     End Sub
 
-    ''' <summary>With DIALOG_SHOTS set to a folder, saves a picture of the screen there (to look at the dialog once).</summary>
-    Private Shared Sub Shot(ByVal name As String)
-        Dim dir As String = Environment.GetEnvironmentVariable("DIALOG_SHOTS")
-        If String.IsNullOrEmpty(dir) Then Return
-        Application.DoEvents()
-        Process.Start("import", "-window root " & IO.Path.Combine(dir, name & ".png")).WaitForExit()
-    End Sub
-
     Private Shared Function Text(ByVal f As Control, ByVal name As String) As String
         Return UiDriver.Find(Of Control)(f, name).Text
     End Function
@@ -59,11 +51,11 @@ Public Class DialogTests
         Dim bills As ListView = UiDriver.Find(Of ListView)(f, "lvwBillNumber")
         bills.Items(0).Selected = True
         UiDriver.Click(f, "cmdSelectBill")
-        Shot(shotName)
+        UiDriver.Shot(shotName)
         seen.Add(bills.Items(0).SubItems(1).Text & "|" & Text(f, "txtCustomerName") & "|" & UiDriver.Find(Of ListView)(f, "lvwShowBillDetail").Items(0).SubItems(1).Text)
         If actionButton IsNot Nothing Then
             OnForm("MessageForm", Sub(m)
-                                      Shot("confirm")
+                                      UiDriver.Shot("confirm")
                                       UiDriver.Click(m, "btnNo")
                                   End Sub)
             UiDriver.Click(f, actionButton)
@@ -83,12 +75,12 @@ Public Class DialogTests
                    OnForm("FormSearchMember", Sub(s)
                                                   UiDriver.Find(Of TextBox)(s, "txtSearch").Text = "anna"
                                                   UiDriver.Click(s, "btnSearch")
-                                                  Shot("searchmember")
+                                                  UiDriver.Shot("searchmember")
                                                   UiDriver.Click(s, "btnOK")
                                               End Sub)
                    UiDriver.Click(f, "xcmdSearchMember")
                    UiDriver.Click(f, "cmdRedeemProduct1")
-                   Shot("redeem")
+                   UiDriver.Shot("redeem")
                    Dim grid As XPTable.Models.Table = UiDriver.Find(Of XPTable.Models.Table)(f, "xptDisplayRedeemDetail")
                    seen.Add(Text(f, "txtMemberName") & "|" & Text(f, "txtCurrentRewardPoint") & "|" & Text(f, "cmdRedeemName1") & "|" & grid.TableModel.Rows(0).Cells(1).Text & "|" & Text(f, "txtAfterRedeemPoint"))
                    ' A click on the delete cell (column 5) of the line removes it.
@@ -105,7 +97,7 @@ Public Class DialogTests
         ' For a discount on a sale only discount schemes are offered, and reprint / void are hidden.
         OnForm("frmRedeemPointTransaction",
                Sub(f)
-                   Shot("redeem-discount")
+                   UiDriver.Shot("redeem-discount")
                    seen.Add(Text(f, "txtMemberName") & "|" & Text(f, "cmdRedeemName1") & "|" & Text(f, "cmdRedeemProduct1") & "|" & UiDriver.Find(Of Control)(f, "xcmdVoidRedeem").Visible)
                    UiDriver.Click(f, "xcmdClose")
                End Sub)
@@ -132,7 +124,7 @@ Public Class DialogTests
     ''' <summary>Answers the staff authorisation dialog with staff 1 (who has every permission).</summary>
     Private Sub AuthoriseAsStaff1()
         OnForm("AuthorizeForm", Sub(a)
-                                    Shot("authorize")
+                                    UiDriver.Shot("authorize")
                                     UiDriver.Find(Of TextBox)(a, "txtStaffCode").Text = "1"
                                     UiDriver.Find(Of TextBox)(a, "txtPassword").Text = "1"
                                     UiDriver.Click(a, "btnOK")
@@ -161,7 +153,7 @@ Public Class DialogTests
         Dim payTypes As DataTable = db.Table("SELECT * FROM PayType ORDER BY PayTypeID")
         Dim seen As String = ""
         OnForm("frmPayByRedeem", Sub(f)
-                                     Shot("paybyredeem")
+                                     UiDriver.Shot("paybyredeem")
                                      seen = Text(f, "lblHeader") & "|" & Text(f, "txtMemberName") & "|" & Text(f, "txtCurrentRewardPoint") & "|" & Text(f, "xcmdRedeemPayment1")
                                      UiDriver.Click(f, "xcmdClose")
                                  End Sub)
@@ -183,17 +175,17 @@ Public Class DialogTests
                                       ' An unknown card is refused with a message.
                                       UiDriver.Find(Of TextBox)(f, "txtPrepaidCardNo").Text = "C999"
                                       OnForm("MessageForm", Sub(m)
-                                                                Shot("message")
+                                                                UiDriver.Shot("message")
                                                                 seen.Add(Text(m, "lblMessage"))
                                                                 UiDriver.Click(m, "btnOK")
                                                             End Sub)
                                       UiDriver.Click(f, "cmdKeyPadOk")
                                       UiDriver.Find(Of TextBox)(f, "txtPrepaidCardNo").Text = "C001"
                                       UiDriver.Click(f, "cmdKeyPadOk")
-                                      Shot("paybyprepaid")
+                                      UiDriver.Shot("paybyprepaid")
                                       seen.Add(Text(f, "txtMemberName") & "|" & Text(f, "txtCurrentPrepaidAmount") & "|" & Text(f, "txtPayAmount"))
                                       OnForm("frmSelectTopupReceiptForPayment", Sub(r)
-                                                                                    Shot("selecttopupreceipt")
+                                                                                    UiDriver.Shot("selecttopupreceipt")
                                                                                     Dim receipts As ListView = UiDriver.Find(Of ListView)(r, "lvwBillNumber")
                                                                                     seen.Add(receipts.Items(0).SubItems(1).Text & "|" & receipts.Items(0).SubItems(3).Text)
                                                                                     UiDriver.Click(r, "cmdCancel")
@@ -221,18 +213,18 @@ Public Class DialogTests
         Dim showCard As Action(Of Form) =
             Sub(i)
                 TypeAndEnter(i, "txtPrepaidCardNo", "C001")
-                Shot("prepaidinfo")
+                UiDriver.Shot("prepaidinfo")
                 seen.Add(Text(i, "txtMemberName") & "|" & Text(i, "txtCurrentPrepaidAmount"))
                 AuthoriseAsStaff1()
                 OnForm("frmAdjustPrepaidAmount", Sub(a)
-                                                     Shot("adjustprepaid")
+                                                     UiDriver.Shot("adjustprepaid")
                                                      seen.Add(Text(a, "txtPrepaidCardNo") & "|" & Text(a, "txtCurrentPrepaidAmount"))
                                                      UiDriver.Click(a, "xcmdCancel")
                                                  End Sub)
                 UiDriver.Click(i, "xcmdEditPrepaidAmount")
                 AuthoriseAsStaff1()
                 OnForm("frmChangeMergePrepaidInfo", Sub(m)
-                                                        Shot("changemergeprepaid")
+                                                        UiDriver.Shot("changemergeprepaid")
                                                         seen.Add(Text(m, "txtCurrentPrepaidCardNo") & "|" & Text(m, "txtCurrentPrepaidAmount"))
                                                         UiDriver.Click(m, "xcmdCancel")
                                                     End Sub)
@@ -241,7 +233,7 @@ Public Class DialogTests
             End Sub
         OnForm("frmManagePrepaidOption",
                Sub(o)
-                   Shot("manageprepaid")
+                   UiDriver.Shot("manageprepaid")
                    OnForm("frmPrepaidInfo", showCard)
                    UiDriver.Click(o, "xcmdPrepaidInfo")
                    AuthoriseAsStaff1()
@@ -250,14 +242,14 @@ Public Class DialogTests
                               TypeAndEnter(r, "txtPrepaidCardNo", "C001")
                               UiDriver.Find(Of ListView)(r, "lvwBillNumber").Items(0).Selected = True
                               UiDriver.Click(r, "cmdSelectBill")
-                              Shot("refundprepaid")
+                              UiDriver.Shot("refundprepaid")
                               seen.Add(Text(r, "txtReceiptNumber") & "|" & Text(r, "txtRefundAmount") & "|" & Text(r, "txtAfterRefundAmount"))
                               OnForm("frmDisplayCompletePrepaidRefundDetail",
                                      Sub(d)
                                          UiDriver.Click(d, "cmdSearchBill")
                                          UiDriver.Find(Of ListView)(d, "lvwBillNumber").Items(0).Selected = True
                                          UiDriver.Click(d, "cmdSelectBill")
-                                         Shot("refundreprint")
+                                         UiDriver.Shot("refundreprint")
                                          seen.Add(Text(d, "txtCardNo") & "|" & Text(d, "txtTopupReceiptNo") & "|" & Text(d, "txtTopupAmount") & "|" & Text(d, "txtRefundAmount"))
                                          UiDriver.Click(d, "cmdClose")
                                      End Sub)
@@ -287,7 +279,7 @@ Public Class DialogTests
         Dim seen As String = ""
         OnForm("frmTopupPrepaid", Sub(f)
                                       TypeAndEnter(f, "txtPrepaidCardNo", "C001")
-                                      Shot("topupprepaid")
+                                      UiDriver.Shot("topupprepaid")
                                       seen = Text(f, "txtCurrentPrepaidAmount") & "|" & Text(f, "txtTopupAmount") & "|" & Text(f, "txtPrepaidTotalAmount")
                                       UiDriver.Click(f, "cmdCancel")
                                   End Sub)

@@ -30,12 +30,11 @@ Public Class PrepaidTests
     End Sub
 
 #Region "Cashier helpers"
-    ''' <summary>Arranges the steps for the next open dialog of this class name (a picture of it when POS_SHOTS names a folder).</summary>
+    ''' <summary>Arranges the steps for the next open dialog of this class name (a picture of it when DIALOG_SHOTS names a folder).</summary>
     Private Sub Answer(ByVal formName As String, ByVal steps As Action(Of Form))
         answers.Add(UiDriver.OnForm(Function(f) f.GetType().Name = formName,
             Sub(f)
-                Dim shots As String = Environment.GetEnvironmentVariable("POS_SHOTS")
-                If Not String.IsNullOrEmpty(shots) Then Diagnostics.Process.Start("import", "-window root " & IO.Path.Combine(shots, formName & ".png")).WaitForExit()
+                UiDriver.Shot(formName)
                 steps(f)
             End Sub))
     End Sub

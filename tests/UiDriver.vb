@@ -48,11 +48,11 @@ Public NotInheritable Class UiDriver
         b.PerformClick()
     End Sub
 
-    ''' <summary>Saves a picture of the form (for looking at it once).</summary>
-    Public Shared Sub Snapshot(ByVal f As Form, ByVal file As String)
-        Using bmp As New Drawing.Bitmap(f.Width, f.Height)
-            f.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, f.Width, f.Height))
-            bmp.Save(file, Drawing.Imaging.ImageFormat.Png)
-        End Using
+    ''' <summary>With DIALOG_SHOTS set to a folder, saves a picture of the screen there (to look at a dialog once).</summary>
+    Public Shared Sub Shot(ByVal name As String)
+        Dim dir As String = Environment.GetEnvironmentVariable("DIALOG_SHOTS")
+        If String.IsNullOrEmpty(dir) Then Return
+        Application.DoEvents()
+        Diagnostics.Process.Start("import", "-window root " & IO.Path.Combine(dir, name & ".png")).WaitForExit()
     End Sub
 End Class
