@@ -24,19 +24,9 @@ Namespace POSDBSQLFront
     ''' <summary>Runs SQL with values passed as parameters (@p0, @p1, ...). Tables come back like CDBUtil.List's.</summary>
     Friend NotInheritable Class ParamSQL
         Friend Shared Function List(ByVal conn As MySqlConnection, ByVal trans As MySqlTransaction, ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
-            Dim dt As New DataTable
             Using cmd As MySqlCommand = NewCommand(conn, trans, sql, values)
-                Using adapter As New MySqlDataAdapter(cmd)
-                    adapter.Fill(dt)
-                End Using
+                Return POSMySQL.POSControl.CDBUtil.Fill(cmd)
             End Using
-            For Each col As DataColumn In dt.Columns
-                col.ReadOnly = False
-                col.AllowDBNull = True
-                col.AutoIncrement = False
-                col.MaxLength = -1
-            Next
-            Return dt
         End Function
 
         Friend Shared Function Execute(ByVal conn As MySqlConnection, ByVal trans As MySqlTransaction, ByVal sql As String, ByVal ParamArray values() As Object) As Integer

@@ -7,11 +7,16 @@ Namespace POSMySQL.POSControl
         End Function
 
         Public Function List(ByVal sql As String, ByVal conn As MySqlConnection, ByVal trans As MySqlTransaction) As DataTable
-            Dim dt As New DataTable
             Using cmd As MySqlCommand = NewCommand(sql, conn, trans)
-                Using adapter As New MySqlDataAdapter(cmd)
-                    adapter.Fill(dt)
-                End Using
+                Return Fill(cmd)
+            End Using
+        End Function
+
+        ''' <summary>Runs the command into a standalone table whose columns are writable and take DBNull.</summary>
+        Friend Shared Function Fill(ByVal cmd As MySqlCommand) As DataTable
+            Dim dt As New DataTable
+            Using adapter As New MySqlDataAdapter(cmd)
+                adapter.Fill(dt)
             End Using
             For Each col As DataColumn In dt.Columns
                 col.ReadOnly = False

@@ -104,20 +104,7 @@ Namespace POSTypeClass
         Public Shared Function InsertOrUpdatePayBySmartcardPrepaidDetailInList(ByRef list As List(Of PaymentDetail_Data), ByVal dtPayType As DataTable, ByVal payTypeIndex As Integer,
                 ByVal payPrice As Decimal, ByVal cardID As Integer, ByVal cardLevelID As Integer, ByVal cardNo As String, ByVal cardRemain As Decimal,
                 ByVal vat As Decimal, ByVal authoStaffID As Integer, ByVal authoReason As String) As Integer
-            Dim payTypeID As Integer = CInt(dtPayType.Rows(payTypeIndex)("PayTypeID"))
-            If list Is Nothing Then list = New List(Of PaymentDetail_Data)
-            Dim index As Integer = list.FindIndex(Function(p) p.PayTypeID = payTypeID AndAlso p.CardID = cardID AndAlso p.CardProductLevelID = cardLevelID)
-            Dim item As PaymentDetail_Data = TakeLine(list, index)
-            item.PayTypeID = payTypeID
-            item.PayPrice = payPrice
-            item.CardID = cardID
-            item.CardProductLevelID = cardLevelID
-            item.CreditCardNumber = cardNo
-            item.CardCurrentAmountMoney = cardRemain
-            item.VAT = vat
-            item.AuthorizeStaffID = authoStaffID
-            item.AuthorizeReason = authoReason
-            Return PutLine(list, index, item)
+            Return InsertOrUpdatePayByPrepaidCardInList(list, dtPayType, payTypeIndex, payPrice, cardID, cardLevelID, 0, cardNo, cardRemain, vat, authoStaffID, authoReason)
         End Function
 
         Private Shared Function TakeLine(ByVal list As List(Of PaymentDetail_Data), ByVal index As Integer) As PaymentDetail_Data

@@ -98,13 +98,6 @@ Namespace XPTable.Models
             _owner.NotifyChanged()
         End Sub
 
-        Protected Overrides Sub SetItem(index As Integer, item As Column)
-            Me(index).Owner = Nothing
-            item.Owner = _owner
-            MyBase.SetItem(index, item)
-            _owner.NotifyChanged()
-        End Sub
-
         Protected Overrides Sub RemoveItem(index As Integer)
             Me(index).Owner = Nothing
             MyBase.RemoveItem(index)
@@ -197,13 +190,6 @@ Namespace XPTable.Models
             _owner.NotifyChanged()
         End Sub
 
-        Protected Overrides Sub SetItem(index As Integer, item As Cell)
-            Me(index).Row = Nothing
-            item.Row = _owner
-            MyBase.SetItem(index, item)
-            _owner.NotifyChanged()
-        End Sub
-
         Protected Overrides Sub RemoveItem(index As Integer)
             Me(index).Row = Nothing
             MyBase.RemoveItem(index)
@@ -261,13 +247,6 @@ Namespace XPTable.Models
         Protected Overrides Sub InsertItem(index As Integer, item As Row)
             item.Owner = _owner
             MyBase.InsertItem(index, item)
-            Renumber()
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, item As Row)
-            Detach(Me(index))
-            item.Owner = _owner
-            MyBase.SetItem(index, item)
             Renumber()
         End Sub
 
