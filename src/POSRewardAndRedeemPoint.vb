@@ -845,7 +845,8 @@ Public Class POSRewardAndRedeemPoint
         ' Nothing is written when no points were earned, and that includes the Loga send and
         ' the summary update.
         If totalCalculatePoint > 0 Then
-            Dim logaCurrentPoint As Decimal
+            ' Without a Loga answer the balance is the local total plus the points earned here.
+            Dim logaCurrentPoint As Decimal = currentPoint + totalCalculatePoint
 
             'Loga Save Point
             If POSLink2OtherSystem.HasiNetLogaFeature Then
@@ -930,7 +931,8 @@ Public Class POSRewardAndRedeemPoint
                     End If
                 Next
             Next
-            ' With the Loga feature on, the summary gets the Loga balance with the flag True.
+            ' With the Loga feature on, the summary gets the Loga balance (or the local one when
+            ' Loga did not answer) with the flag True.
             ' Otherwise it gets only the points earned here with the flag False.
             ' CheckCanVoidTransaction uses the same pairing: the Loga balance with True, and
             ' one transaction's points with False.
@@ -1065,8 +1067,9 @@ Public Class POSRewardAndRedeemPoint
                         Dim dtOrderDetail_OtherCalculateBase As New DataTable
                         Dim dtPayDetail_OtherPayCalculateBase As New DataTable
                         Dim dtPointSetting As DataTable = RewardRedeemPointMySQL.GetPointSettingValue(dbUtil, conn, dbTrans, saleDate, shopID, groupOfProductID, dtOrderDetail, dtPayDetail, dtPayDetail_OtherPayCalculateBase, dtDiscountDetail, dtOrderDetail_OtherCalculateBase)
+                        ' A bill with no point setting earns nothing.
                         If dtPointSetting.Rows.Count = 0 Then
-                            Return False
+                            Exit Select
                         End If
 
                         Dim rewardData As New CalculateRewardPoint_Data

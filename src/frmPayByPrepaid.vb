@@ -147,6 +147,7 @@ Friend Class frmPayByPrepaid
             txtPayAmount.SelectAll()
             Return False
         End If
+        dclPayMoney = CDec(txtPayAmount.Text)
 
         Dim fAmountAmountLeft As Decimal = currentPrepaidCardDetail.CurrentPrepaidAmount - dclPayMoney
         If fAmountAmountLeft < 0 Then

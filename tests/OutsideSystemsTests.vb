@@ -206,7 +206,7 @@ Public Class OutsideSystemsTests
     End Sub
 
     <Fact>
-    Public Sub LogaDownRefusesTheVoidAndLeavesTheEarnWithoutItsTid()
+    Public Sub LogaDownRefusesTheVoidAndLeavesTheEarnWithoutItsTidOnTheLocalBalance()
         Shop("HasiNetLogaFeature = 1")
         LinkLoga(7, 100)
         db.Exec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (7, 50, NOW())")
@@ -216,6 +216,12 @@ Public Class OutsideSystemsTests
         Dim earnRow As DataRow = db.Table("SELECT PreviousPoint, Reason FROM RewardPointHistory WHERE TransactionID = 5 AND PointType = 1").Rows(0)
         Assert.Equal(50D, CDec(earnRow("PreviousPoint")))
         Assert.Equal("", earnRow("Reason"))
+        ' Without a Loga answer the balance is the local one plus the points earned; so for a member with no Loga link.
+        Assert.Equal(70D, LocalPoint(7))
+        AddMember(8, "M8")
+        db.Exec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (8, 50, NOW())")
+        Assert.Equal(20D, Earn(6, 8, 2, "R6"))
+        Assert.Equal(70D, LocalPoint(8))
 
         Dim answer As Thread = AnswerMessage()
         Assert.False(POSRewardAndRedeemPoint.CheckCanVoidTransaction(db.DbUtil, db.Conn, 5, 1))

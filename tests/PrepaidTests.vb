@@ -322,6 +322,30 @@ Public Class PrepaidTests
     End Sub
 
     <Fact>
+    Public Sub PayDialogRefusesAKeypadAmountAboveTheCardsBalance()
+        ' Card 1001 holds 500, the bill 700: 600 tapped on the keypad, then OK.
+        Dim messages As New List(Of String)
+        Answer("frmPayByPrepaid", Sub(f)
+                                      KeyIn(f, "txtPrepaidCardNo", "1001", True)
+                                      UiDriver.Find(Of TextBox)(f, "txtPayAmount").Focus()
+                                      For Each key As String In {"Clear", "Six", "Zero", "Zero"}
+                                          UiDriver.Click(f, "cmdKeyPad" & key)
+                                      Next
+                                      OkMessage(messages)
+                                      UiDriver.Click(f, "xcmdSubmitPayment")
+                                      UiDriver.Click(f, "xcmdClose")
+                                  End Sub)
+        Dim payments As New List(Of PaymentDetail_Data)
+        Dim payPrice As Decimal, index As Integer
+        Assert.False(POSRewardAndRedeemPoint.PayByPrepaid(db.DbUtil, db.Conn, Bill(73, 700D, 7), payments, PayTypes(), 1, 700D, 0, "", payPrice, index))
+
+        Assert.Equal("จำนวนเงินของ Prepaid นี้ไม่เพียงพอกับจำนวนเงินที่ป้อน", Assert.Single(messages))
+        Assert.Empty(payments)
+        Assert.Equal(500D, Balance("1001"))
+        Assert.Equal(0, CInt(db.Value("SELECT COUNT(*) FROM PrepaidCardHistory")))
+    End Sub
+
+    <Fact>
     Public Sub ABillWithATopupRefusesPrepaidPaymentAndAMemberOnlyTopupNeedsAMember()
         db.Exec("INSERT INTO ProductPrepaidSetting (ProductPrepaidID, ProductID, AddPrepaidAmount, ForMemberOnly) VALUES (1, 901, 100, 1);" &
                 "INSERT INTO OrderDetailFront (TransactionID, ComputerID, OrderDetailID, ProductID, OrderStatusID, Amount) VALUES (72, 1, 1, 901, 1, 1)")

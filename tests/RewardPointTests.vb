@@ -190,6 +190,26 @@ Public Class RewardPointTests
     End Sub
 
     <Fact>
+    Public Sub RecalculationSkipsABillWithNoPointSettingAndCommitsTheRest()
+        Member(1, 0)
+        Setting(1, 2, 100, 1D, "101")
+        db.Exec("INSERT INTO DocumentType VALUES (1, 0, 0, 1, 'INV')")
+        ' Member 1's bills in receipt order: 1000 of product 101, 500 of product 999 (no setting), 100 of product 101.
+        For Each t As Decimal() In {New Decimal() {1, 101, 1000}, New Decimal() {2, 999, 500}, New Decimal() {3, 101, 100}}
+            Bill(CInt(t(0)), False, {t(1), 1, 1, t(2), t(2)})
+            db.Exec("UPDATE OrderTransaction SET MemberDiscountID = 1, DocType = 1, ReceiptYear = 2024, ReceiptMonth = 3, ReceiptID = " & t(0) & " WHERE TransactionID = " & t(0))
+            db.Exec("INSERT INTO PayDetail VALUES (" & t(0) & ", 1, 1, 1, 0, " & t(2) & ")")
+        Next
+        Dim resultText As String = Nothing
+        Assert.True(POSRewardAndRedeemPoint.ReCalculateAndInsertRewardPoint(db.DbUtil, db.Conn, 1, SaleDay, SaleDay, 1, Stamp, 1, resultText))
+        Assert.Equal("", resultText)
+        Assert.Equal("1:10,3:1", db.Value("SELECT GROUP_CONCAT(TransactionID, ':', FLOOR(TotalPoint) ORDER BY TransactionID) FROM RewardPointHistory"))
+        Assert.Equal(11D, POSRewardAndRedeemPoint.MemberTotalRewardPoint(db.DbUtil, db.Conn, 1))
+        ' The recalculation's transaction is closed: the host can begin its next one.
+        db.Conn.BeginTransaction().Rollback()
+    End Sub
+
+    <Fact>
     Public Sub Job4_ActivationGivesTheSettingsPointsOnlyToAMemberAtZero()
         Member(1, 0)
         Setting(1, 4, 0, 50D, "")
