@@ -67,15 +67,25 @@ Namespace ClspRoMiSeForWeb
             End Try
         End Function
 
-        ' Puts each table's rows into the same-named head-office table (REPLACE), using the columns both have.
+        ' Puts each table's rows into the same-named head-office table (REPLACE), using the columns both have, in one
+        ' head-office transaction. The histories go first: a RewardPointHistory (PrepaidCardHistory) row moves the
+        ' member's RewardPointSummary (the card's PrepaidCardInfo amount) there by its TotalPoint (Amount) less what
+        ' head office held for that row, 0 for a new one, so a row sent again moves nothing; a PrepaidCardInfo row sent
+        ' with them is stored last. Once head office has them, the shop's rows sent get AlreadyExportToHQ = 1 through conn.
         Public Shared Function SetRewardPointOrPrepaidCardHistoryDataSetToHQ(ByVal conn As MySqlConnection, ByVal ds As DataSet, ByRef resultText As String) As Boolean
             resultText = ""
+            Dim tables As List(Of DataTable) = ds.Tables.Cast(Of DataTable)().OrderBy(Function(t) If(t.TableName.EndsWith("History"), 0, 1)).ToList()
+            Dim keys As New List(Of String())
             Try
-                Using hq As MySqlConnection = OpenHQ()
-                    For Each dt As DataTable In ds.Tables
-                        SendTableToHQ(hq, dt)
+                Using hq As MySqlConnection = OpenHQ(), trans As MySqlTransaction = hq.BeginTransaction()
+                    For Each dt As DataTable In tables
+                        keys.Add(SendTableToHQ(hq, trans, dt))
                     Next
+                    trans.Commit()
                 End Using
+                For i As Integer = 0 To tables.Count - 1
+                    If tables(i).Columns.Contains("AlreadyExportToHQ") Then MarkSent(conn, tables(i), keys(i))
+                Next
                 Return True
             Catch ex As Exception
                 resultText = "Head office: " & ex.Message
@@ -83,10 +93,12 @@ Namespace ClspRoMiSeForWeb
             End Try
         End Function
 
-        Private Shared Sub SendTableToHQ(ByVal hq As MySqlConnection, ByVal dt As DataTable)
+        ' Stores the rows and returns the head-office table's key columns.
+        Private Shared Function SendTableToHQ(ByVal hq As MySqlConnection, ByVal trans As MySqlTransaction, ByVal dt As DataTable) As String()
             Dim table As String = "`" & dt.TableName.Replace("`", "``") & "`"
             Dim hqColumns As New DataTable
-            Using adapter As New MySqlDataAdapter("SELECT * FROM " & table & " LIMIT 0", hq)
+            Using adapter As New MySqlDataAdapter(New MySqlCommand("SELECT * FROM " & table & " LIMIT 0", hq, trans))
+                adapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
                 adapter.Fill(hqColumns)
             End Using
             Dim names As New List(Of String)
@@ -99,15 +111,34 @@ Namespace ClspRoMiSeForWeb
             For i As Integer = 0 To names.Count - 1
                 sql &= If(i = 0, "", ", ") & "@p" & i
             Next
-            Using cmd As New MySqlCommand(sql & ")", hq)
-                For Each row As DataRow In dt.Rows
-                    cmd.Parameters.Clear()
-                    For i As Integer = 0 To names.Count - 1
-                        cmd.Parameters.AddWithValue("@p" & i, row(names(i)))
-                    Next
-                    cmd.ExecuteNonQuery()
-                Next
-            End Using
+            sql &= ")"
+            Dim isPointHistory As Boolean = String.Equals(dt.TableName, "RewardPointHistory", StringComparison.OrdinalIgnoreCase)
+            Dim isCardHistory As Boolean = String.Equals(dt.TableName, "PrepaidCardHistory", StringComparison.OrdinalIgnoreCase)
+            Dim amountColumn As String = If(isPointHistory, "TotalPoint", "Amount")
+            For Each row As DataRow In dt.Rows
+                If isPointHistory OrElse isCardHistory Then
+                    Dim held As DataTable = POSDBSQLFront.ParamSQL.List(hq, trans, "SELECT " & amountColumn & " FROM " & table & " WHERE HistoryID = @p0 AND HistoryComputerID = @p1", row("HistoryID"), row("HistoryComputerID"))
+                    Dim change As Decimal = CDec(row(amountColumn)) - If(held.Rows.Count = 0, 0D, CDec(held.Rows(0)(0)))
+                    If change <> 0 AndAlso isPointHistory Then
+                        POSDBSQLFront.ParamSQL.Execute(hq, trans, "INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (@p0, @p1, NOW()) " &
+                                                       "ON DUPLICATE KEY UPDATE TotalPoint = TotalPoint + VALUES(TotalPoint), UpdateDate = NOW()", row("MemberID"), change)
+                    ElseIf change <> 0 Then
+                        POSDBSQLFront.ParamSQL.Execute(hq, trans, "UPDATE PrepaidCardInfo SET CurrentAmountMoney = CurrentAmountMoney + @p0, UpdateDate = NOW() " &
+                                                       "WHERE CardID = @p1 AND ProductLevelID = @p2", change, row("CardID"), row("ProductLevelID"))
+                    End If
+                End If
+                POSDBSQLFront.ParamSQL.Execute(hq, trans, sql, names.Select(Function(n) row(n)).ToArray())
+            Next
+            Return hqColumns.PrimaryKey.Select(Function(c) c.ColumnName).ToArray()
+        End Function
+
+        ' Sets AlreadyExportToHQ = 1 on the shop's rows of dt, found by the key columns.
+        Private Shared Sub MarkSent(ByVal conn As MySqlConnection, ByVal dt As DataTable, ByVal keys As String())
+            Dim sql As String = "UPDATE `" & dt.TableName.Replace("`", "``") & "` SET AlreadyExportToHQ = 1 WHERE " &
+                String.Join(" AND ", keys.Select(Function(k, i) "`" & k & "` = @p" & i))
+            For Each row As DataRow In dt.Rows
+                POSDBSQLFront.ParamSQL.Execute(conn, Nothing, sql, keys.Select(Function(k) row(k)).ToArray())
+            Next
         End Sub
 
         Private Shared Function OpenHQ() As MySqlConnection

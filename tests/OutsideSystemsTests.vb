@@ -98,12 +98,15 @@ Public Class OutsideSystemsTests
         Shop("HasRedeemFeature = 2, PrepaidFeatureType = 2, MemberPromotionPackageFeature = 2")
         Dim bill As New POSTypeClass.Data_TransactionDetail With {.TransactionID = 5, .ComputerID = 1, .SaleDate = Date.Today}
         ' Taking back a points payment (redeem bill 11 paid 40 points on bill 5) sends its void rows (type 4).
+        ' Head office holds what the shop holds: member 7 with 60 points, card 3 with 75.
         AddMember(7, "M007")
         db.Exec("INSERT INTO RewardPointSummary (MemberID, TotalPoint, UpdateDate) VALUES (7, 60, NOW())")
+        HqExec("INSERT INTO RewardPointSummary (MemberID, TotalPoint) VALUES (7, 60); INSERT INTO PrepaidCardInfo (CardID, ProductLevelID, CardNo, CurrentAmountMoney) VALUES (3, 1, 'C003', 75)")
         AddHeldPayment(11, 5, 7, 40)
         Assert.True(POSRewardAndRedeemPoint.DeletePaymentByRedeemFromList(db.DbUtil, db.Conn, bill, 11, 1, 1, Date.Today, 1))
         Assert.Equal(40D, CDec(HqValue("SELECT TotalPoint FROM RewardPointHistory WHERE TransactionID = 11 AND PointType = 4 AND MemberID = 7")))
         Assert.Equal(100D, LocalPoint(7))
+        Assert.Equal(100D, HqPoint(7))
 
         ' Taking back a prepaid card payment (card 3 paid 25 on bill 5, pay line 1) sends its void row (type 4).
         db.Exec("INSERT INTO PrepaidCardInfo (CardID, ProductLevelID, CardNo, CurrentAmountMoney) VALUES (3, 1, 'C003', 75)")
@@ -111,6 +114,7 @@ Public Class OutsideSystemsTests
                 "VALUES ('P1', 1, 3, 1, 2, -25, 100, CURDATE(), 5, 1, 1)")
         Assert.True(POSRewardAndRedeemPoint.Prepaid_DeletePaymentByPrepaidFromList(db.DbUtil, db.Conn, bill, 3, 1, 1, 1, Date.Today, 1))
         Assert.Equal(25D, CDec(HqValue("SELECT Amount FROM PrepaidCardHistory WHERE TransactionID = 5 AND PrepaidType = 4 AND CardID = 3")))
+        Assert.Equal(100D, CDec(HqValue("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 3")))
 
         db.Exec("INSERT INTO MemberPromotionPackage (PackageID) VALUES ('PK1'), ('PK2')")
         db.Exec("INSERT INTO MemberPromotionPackageComponent (PackageID, ComponentID) VALUES ('PK1', 1), ('PK1', 2)")
@@ -122,6 +126,23 @@ Public Class OutsideSystemsTests
         Assert.Equal(2L, CLng(HqValue("SELECT COUNT(*) FROM MemberPromotionPackageComponent WHERE PackageID = 'PK1'")))
         Assert.Equal(1L, CLng(HqValue("SELECT COUNT(*) FROM MemberPromotionPackageDetail WHERE PackageID = 'PK1'")))
         Assert.Empty(port.Take(0))
+        ' The rows head office stored are marked sent at the shop (R reward and P prepaid history by type, packages, package
+        ' details D); the rows not sent (the held payment's type 3, the paid-back type 6, package PK2) are not.
+        Const Flags As String = "SELECT GROUP_CONCAT(f ORDER BY f) FROM (SELECT CONCAT('R', PointType, ':', AlreadyExportToHQ) f FROM RewardPointHistory UNION ALL " &
+            "SELECT CONCAT('P', PrepaidType, ':', AlreadyExportToHQ) FROM PrepaidCardHistory UNION ALL SELECT CONCAT(PackageID, ':', AlreadyExportToHQ) FROM MemberPromotionPackage UNION ALL " &
+            "SELECT CONCAT('D', DetailID, ':', AlreadyExportToHQ) FROM MemberPromotionPackageDetail) t"
+        Assert.Equal("D1:1,P4:1,P6:0,PK1:1,PK2:0,R3:0,R4:1", CStr(db.Value(Flags)))
+
+        ' The same rows sent again move neither balance.
+        Dim again As New DataSet
+        For Each table As String In {"RewardPointHistory", "PrepaidCardHistory"}
+            again.Tables.Add(db.Table("SELECT * FROM " & table & " WHERE AlreadyExportToHQ = 1"))
+            again.Tables(again.Tables.Count - 1).TableName = table
+        Next
+        Assert.True(CallWebservice.SetRewardPointOrPrepaidCardHistoryDataSetToHQ(db.Conn, again, text))
+        Assert.Equal(100D, HqPoint(7))
+        Assert.Equal(100D, CDec(HqValue("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 3")))
+        Assert.Equal("D1:1,P4:1,P6:0,PK1:1,PK2:0,R3:0,R4:1", CStr(db.Value(Flags)))
     End Sub
 
     <Fact>
@@ -147,6 +168,7 @@ Public Class OutsideSystemsTests
         Dim text As String = Nothing
         Assert.False(POSRewardAndRedeemPoint.MemberPromotionPackage_SendPromotionPackageDataSetViaClsWebService(db.DbUtil, db.Conn, {"PK1"}, text))
         Assert.StartsWith("SendMemberPromotionPackageDataSetToHQViaClsWebService Failed : Head office:", text)
+        Assert.Equal(0, CInt(db.Value("SELECT AlreadyExportToHQ FROM MemberPromotionPackage")))
         Assert.Equal({"8|0|0"}, port.Take(1))
     End Sub
 
@@ -281,6 +303,64 @@ Public Class OutsideSystemsTests
         Assert.Equal(100D, CDec(db.Value("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 3")))
         Assert.Equal(100D, CDec(HqValue("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 3")))
         Assert.Equal(25D, CDec(HqValue("SELECT Amount FROM PrepaidCardHistory WHERE CardID = 3 AND PrepaidType = 5")))
+    End Sub
+
+    <Fact>
+    Public Sub OnlineRedeemMovesTheHeadOfficeBalanceSoTheNextLookUpShowsWhatIsLeft()
+        Shop("HasRedeemFeature = 2, SearchMemberOnline = 0")
+        AddMember(1, "M001")
+        HqExec("INSERT INTO RewardPointSummary (MemberID, TotalPoint) VALUES (1, 640)")
+        db.Exec("INSERT INTO ProductGroup VALUES (1, 1); INSERT INTO ProductDept VALUES (1, 1); INSERT INTO Products (ProductID, ProductDeptID, ProductCode, ProductName) VALUES (11, 1, 'P11', 'Mug');" &
+                "INSERT INTO RedeemPointSetting (RedeemID, RedeemTypeID, RedeemName, RedeemFromDate, RedeemPoint) VALUES (1, 1, 'Gifts', '2000-01-01', 30);" &
+                "INSERT INTO RedeemPointShopLink VALUES (1, 1); INSERT INTO RedeemPointProduct VALUES (1, 11)")
+        Dim shown As New List(Of String)
+        Dim cashier As Thread = UiDriver.OnForm(Function(f) f.GetType().Name = "frmRedeemPointTransaction",
+                                                Sub(f)
+                                                    Dim memberCode As TextBox = UiDriver.Find(Of TextBox)(f, "txtMemberCode")
+                                                    memberCode.Text = "M001"
+                                                    PressEnter(memberCode)
+                                                    shown.Add(UiDriver.Find(Of Control)(f, "txtCurrentRewardPoint").Text)
+                                                    UiDriver.Click(f, "cmdRedeemName1")
+                                                    UiDriver.Click(f, "cmdRedeemProduct1")
+                                                    UiDriver.Click(f, "xcmdSubmitRedeemPoint")
+                                                    memberCode.Text = "M001"
+                                                    PressEnter(memberCode)
+                                                    shown.Add(UiDriver.Find(Of Control)(f, "txtCurrentRewardPoint").Text)
+                                                    UiDriver.Click(f, "xcmdClose")
+                                                End Sub)
+        POSRewardAndRedeemPoint.RedeemPoint(db.DbUtil, db.Conn, 0)
+        cashier.Join()
+        Assert.Equal({"640.00", "610.00"}, shown)
+        Assert.Equal(-30D, CDec(HqValue("SELECT TotalPoint FROM RewardPointHistory WHERE PointType = 3 AND MemberID = 1")))
+        Assert.Equal(610D, HqPoint(1))
+        Assert.Equal(610D, LocalPoint(1))
+    End Sub
+
+    <Fact>
+    Public Sub CardPaymentMovesTheHeadOfficeAmountSoTheNextBillShowsWhatIsLeft()
+        Shop("PrepaidFeatureType = 2")
+        HqExec("INSERT INTO PrepaidCardInfo (CardID, ProductLevelID, CardNo, CurrentAmountMoney) VALUES (100, 1, 'C-100', 300)")
+        Dim shown As New List(Of String)
+        For Each transID As Integer In {5, 6}
+            Dim cashier As Thread = UiDriver.OnForm(Function(f) f.GetType().Name = "frmPayByPrepaid",
+                                                    Sub(f)
+                                                        Dim cardNo As TextBox = UiDriver.Find(Of TextBox)(f, "txtPrepaidCardNo")
+                                                        cardNo.Text = "C-100"
+                                                        PressEnter(cardNo)
+                                                        shown.Add(UiDriver.Find(Of Control)(f, "txtCurrentPrepaidAmount").Text)
+                                                        UiDriver.Click(f, If(transID = 5, "xcmdSubmitPayment", "xcmdClose"))
+                                                    End Sub)
+            Dim bill As New POSTypeClass.Data_TransactionDetail With {.TransactionID = transID, .ComputerID = 1, .SaleDate = Date.Today}
+            bill.TransactionSummary.fGrandTotalPrice = 120
+            Dim payPrice As Decimal, index As Integer
+            Assert.Equal(transID = 5, POSRewardAndRedeemPoint.PayByPrepaid(db.DbUtil, db.Conn, bill, New List(Of POSTypeClass.PaymentDetail_Data),
+                                                                           db.Table("SELECT * FROM PayType WHERE PayTypeID = 9"), 0, 120, 0, "", payPrice, index))
+            cashier.Join()
+        Next
+        Assert.Equal({"300.00", "180.00"}, shown)
+        Assert.Equal(-120D, CDec(HqValue("SELECT Amount FROM PrepaidCardHistory WHERE CardID = 100 AND PrepaidType = 2")))
+        Assert.Equal(180D, CDec(HqValue("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 100")))
+        Assert.Equal(1, CInt(db.Value("SELECT AlreadyExportToHQ FROM PrepaidCardHistory WHERE CardID = 100")))
     End Sub
 
     <Fact>
