@@ -1731,9 +1731,12 @@ Friend Class RewardRedeemPointMySQL
             End If
             If checkBreakInsert = True Then
                 sqlStr = groupOfHistoryIDForInsertIntoReWardPointBackup.ToString
-                sqlStr = Mid(sqlStr, 1, Len(sqlStr) - 2)
-                sqlStr = "Insert INTO PointForClearHistoryBackup(HistoryID, MemberID, TotalPoint) VALUES " & sqlStr
-                dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
+                ' Zero totals are skipped, so a batch can be empty.
+                If sqlStr <> "" Then
+                    sqlStr = Mid(sqlStr, 1, Len(sqlStr) - 2)
+                    sqlStr = "Insert INTO PointForClearHistoryBackup(HistoryID, MemberID, TotalPoint) VALUES " & sqlStr
+                    dbUtil.sqlExecute(sqlStr, objCnn, objTrans)
+                End If
                 groupOfHistoryIDForInsertIntoReWardPointBackup = New System.Text.StringBuilder
                 j = 0
             End If

@@ -104,6 +104,18 @@ Public Class HousekeepingTests
     End Sub
 
     <Fact>
+    Public Sub ClearWorksWhenEveryMembersOldBackupRowsAddUpToZero()
+        Using db As New TestDb
+            Add(db, Backup, 104, 1, 10, "2025-01-05")
+            Add(db, Backup, 104, 3, -10, "2025-01-20")
+
+            Assert.True(Clear(db, "2025-04-10"))
+
+            Assert.Equal(0, CInt(db.Value("SELECT COUNT(*) FROM RewardPointHistoryBackup")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ResetBringsTheListedMembersToZeroOnTheDate()
         Using db As New TestDb
             Add(db, Hist, 1, 1, 100, "2024-01-10")
