@@ -1731,7 +1731,6 @@ Friend Class RewardRedeemPointMySQL
             End If
             If checkBreakInsert = True Then
                 sqlStr = groupOfHistoryIDForInsertIntoReWardPointBackup.ToString
-                ' Zero totals are skipped, so a batch can be empty.
                 If sqlStr <> "" Then
                     sqlStr = Mid(sqlStr, 1, Len(sqlStr) - 2)
                     sqlStr = "Insert INTO PointForClearHistoryBackup(HistoryID, MemberID, TotalPoint) VALUES " & sqlStr
