@@ -656,7 +656,6 @@ Module PrepaidCardModule
                                                             ByVal insertFromComID As Integer, ByVal voidNote As String) As Boolean
 
         Dim isTopup As Boolean = False
-        voidNote = ""
 
         Dim amount As Decimal
         Dim dtCard, dtHistory As DataTable
@@ -677,7 +676,10 @@ Module PrepaidCardModule
             If dtHistory.Rows(i).Item("AlreadyProcess") = 0 Then
                 dtCard = PrepaidCardSQL.GetPrepaidCardInfo(clsVariable.POSDBUtil, clsVariable.POSConn, dtHistory.Rows(i).Item("CardID"), dtHistory.Rows(i).Item("ProductLevelID"))
                 If dtCard.Rows.Count > 0 Then
-                    cardList.Add(InsertPrepaidCardData(clsVariable, dtCard))
+                    Dim storedAmount As Decimal = CDec(dtCard.Rows(0).Item("CurrentAmountMoney"))
+                    cardInfo = InsertPrepaidCardData(clsVariable, dtCard)
+                    cardInfo.CurrentPrepaidAmount = storedAmount
+                    cardList.Add(cardInfo)
                 End If
 
                 For j = i To dtHistory.Rows.Count - 1

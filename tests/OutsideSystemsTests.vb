@@ -361,6 +361,14 @@ Public Class OutsideSystemsTests
         Assert.Equal(-120D, CDec(HqValue("SELECT Amount FROM PrepaidCardHistory WHERE CardID = 100 AND PrepaidType = 2")))
         Assert.Equal(180D, CDec(HqValue("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 100")))
         Assert.Equal(1, CInt(db.Value("SELECT AlreadyExportToHQ FROM PrepaidCardHistory WHERE CardID = 100")))
+        ' Voiding the paid bill once the card is marked offline puts the 120 back on its stored 180, with the host's note.
+        db.Exec("UPDATE PrepaidCardInfo SET OnlineStatus = 0 WHERE CardID = 100")
+        Using trans As MySqlTransaction = db.Conn.BeginTransaction()
+            Assert.True(POSRewardAndRedeemPoint.Prepaid_VoidTransaction(db.DbUtil, db.Conn, trans, 5, 1, 1, Date.Today, "NOW()", 1, "wrong card"))
+            trans.Commit()
+        End Using
+        Assert.Equal(300D, CDec(db.Value("SELECT CurrentAmountMoney FROM PrepaidCardInfo WHERE CardID = 100")))
+        Assert.Equal("wrong card", db.Value("SELECT PrepaidComment FROM PrepaidCardHistory WHERE CardID = 100 AND PrepaidType = 4"))
     End Sub
 
     <Fact>
