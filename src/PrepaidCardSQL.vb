@@ -36,7 +36,7 @@ staffID, prepaidComment, historyDateTime, historyDateTime)
         ' StringForPrepaidHistory. groupOfHistory must hold one or more comma-separated "(...)"
         ' tuples; an empty string leaves invalid SQL.
         strSQL = "Insert INTO PrepaidCardHistory(HistoryID, HistoryComputerID, CardID, ProductLevelID, PrepaidType, Amount, PreviousAmount, PrepaidDate, ReceiptNumber, TransactionID, ComputerID, OrderID, MemberID, StaffID, PrepaidComment, InsertProductLevelID, ShopCode, ShopName, HistoryDateTime, InsertAtHQDateTime, AlreadyExportToHQ)VALUES" & groupOfHistory
-        dbUtil.sqlExecute(strSQL, objCnn, objTrans)
+        affectedRows = dbUtil.sqlExecute(strSQL, objCnn, objTrans)
         Return affectedRows
     End Function
     ''' <summary>
