@@ -78,13 +78,14 @@ Friend Class CalculateRewardPoint_Data
                     If canCalLevel Then
                         rFound = dtSpecialDay.Select("RewardSettingID = " & rRewardSetting.Item("RewardSettingID") & " AND ForMemberBirthDay = 1 AND IsInMonthOfBirthDay = 0 ")
                         For aLoop = 0 To rFound.Length - 1
-                            ' The window runs from DayBeforeBirthDay days before the sale to
-                            ' DayAfterBirthDay days after it. With 3 and 2 around a sale on 14
-                            ' March, the window is 11 to 16 March, so a 15 March birthday matches.
+                            ' The window runs from DayAfterBirthDay days before the sale to
+                            ' DayBeforeBirthDay days after it. With 3 before and 2 after around a
+                            ' sale on 14 March, the window is 12 to 17 March, so a 15 March
+                            ' birthday matches.
                             ' The birthday is kept in the sale year, so a window crossing New Year
                             ' does not reach a birthday in the other year.
-                            nDay = saleDate.AddDays(-rFound(aLoop).Item("DayBeforeBirthDay"))   'หาวันเริ่มต้น
-                            aDay = saleDate.AddDays(rFound(aLoop).Item("DayAfterBirthDay"))     'หาวันสุดท้าย
+                            nDay = saleDate.AddDays(-rFound(aLoop).Item("DayAfterBirthDay"))   'หาวันเริ่มต้น
+                            aDay = saleDate.AddDays(rFound(aLoop).Item("DayBeforeBirthDay"))     'หาวันสุดท้าย
                             If bDay >= nDay And bDay <= aDay Then
                                 ' The stored date is the original MemberBirthDay from dtMember,
                                 ' not the shifted one.
@@ -99,9 +100,9 @@ Friend Class CalculateRewardPoint_Data
                         rFound = dtSpecialDay.Select("RewardSettingID = " & rRewardSetting.Item("RewardSettingID") & " AND ForMemberBirthDay = 1 AND IsInMonthOfBirthDay = 1 ")
                         For aLoop = 0 To rFound.Length - 1
                             ' For a sale on 20 February of a leap year, the start is day 20 + 1 -
-                            ' 20 = 1 February. The end is 20 March minus 20 days = 29 February.
+                            ' 20 = 1 February. The end is 1 March minus one day = 29 February.
                             nDay = saleDate.AddDays(1 - saleDate.Day) 'หาวันเริ่มต้น
-                            aDay = saleDate.AddMonths(1).AddDays(-saleDate.Day)  'หาวันสุดท้าย
+                            aDay = nDay.AddMonths(1).AddDays(-1)  'หาวันสุดท้าย
                             If bDay >= nDay And bDay <= aDay Then
                                 newObj.CalculateDetailList.Add(RewardPointLevel_Data.NewRewardPointLevel(newObj.RewardSettingID, rFound(aLoop).Item("SpecialSettingID"), 1, rFound(aLoop).Item("CalculatePrice"), rFound(aLoop).Item("PerPoint"), dtMember.Rows(0).Item("MemberBirthDay")))
                                 canCalLevel = False

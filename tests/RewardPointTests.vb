@@ -364,6 +364,8 @@ Public Class RewardPointTests
         Assert.Equal(2D, Earn(4, 2, 102, 1, 1, 100, 100))    ' the special days of March
         db.Exec("UPDATE RewardPointSpecialDaySetting SET ToDate = '2024-03-13' WHERE SpecialSettingID = 2")
         Assert.Equal(1D, Earn(5, 2, 102, 1, 1, 100, 100))    ' the setting's own rate
+        Member(3, 5, "'1990-03-17'")
+        Assert.Equal(3D, Earn(6, 3, 102, 1, 1, 100, 100))    ' a sale 3 days before the birthday
     End Sub
 
     <Fact>
