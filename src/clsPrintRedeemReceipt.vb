@@ -215,8 +215,8 @@ Friend Class clsPrintRedeemReceipt
     ''' printing itself arrive through the device's error event, not as exceptions caught here. The
     ''' first TransactionPrint call starts buffering everything up to the closing TransactionPrint
     ''' call. The buffered lines, the feed and the cut are then printed as one unit. If an exception
-    ''' is thrown between the two calls, the closing call is not reached. The catch block only shows
-    ''' the message and returns False.
+    ''' is thrown between the two calls, the catch block closes the transaction, shows the message
+    ''' and returns False.
     ''' </summary>
     Friend Function PrintReportFromOPOS() As Boolean
         Try
@@ -234,8 +234,8 @@ Friend Class clsPrintRedeemReceipt
             For paItemCount = 0 To _printReceiptList.Count - 1
                 tmpPrintLineData = _printReceiptList.Item(paItemCount)
                 ' The LineType codes mirror those in pdocPrintReport_PrintPage, so both printer
-                ' paths must be changed together. Type 14 (barcode) has no case here and falls to
-                ' Case Else. Voucher barcode lines therefore print nothing on an OPOS printer.
+                ' paths must be changed together. Type 14 (barcode) prints its number as centred
+                ' text on an OPOS printer.
                 ' Type 11 maps to the price-first four-column call, which differs from the Windows
                 ' path.
                 Select Case tmpPrintLineData.LineType
@@ -267,6 +267,8 @@ Friend Class clsPrintRedeemReceipt
                         ' Prints the logo bitmap held by the printer. This is independent of the
                         ' HeaderLogo check made when the lines were prepared.
                         Call ReceiptPrintUtil.PrintBitmapLogo(clsUtilData.OPOSReceiptPrinter)
+                    Case 14 'Bar Code
+                        ReceiptPrintUtil.PrintInCenter(clsUtilData.OPOSReceiptPrinter, tmpPrintLineData.LeftText, clsUtilData.OPOSPrinterCodePage, shelfPosition, tmpPrintLineData.IsUnderLine, printProductLotNumber, printProductExpireDate)
                     Case Else
 
                 End Select
@@ -279,6 +281,10 @@ Friend Class clsPrintRedeemReceipt
 
             Return True
         Catch ex As Exception
+            Try
+                clsUtilData.OPOSReceiptPrinter.TransactionPrint(POSPrinterConst.PTR_S_RECEIPT, POSPrinterConst.PTR_TP_NORMAL)
+            Catch
+            End Try
             MsgBox(ex.Message)
             Return False
         End Try
