@@ -638,12 +638,15 @@ Friend Class frmAdjustPrepaidAmount
         ' The card is read again before the final check. Both the window and the total below are
         ' rebuilt from _prepaidInfo, so the negative-balance test uses whatever balance this call
         ' leaves there, not the one shown when the form opened.
-        Call PrepaidCardModule.GetPrepaidCardDataTableFromCardID(clsVariable, _
+        If PrepaidCardModule.GetPrepaidCardDataTableFromCardID(clsVariable, _
                                                _prepaidInfo.CardID, _
                                                _prepaidInfo.CardProductLevelID, _
                                                _prepaidInfo, _
                                                typeIsPrepaid, _
-                                               errorMessage)
+                                               errorMessage) = False Then
+            POSFrontAuthorizeAndMessage.MessageDialog(errorMessage, GetLanguageText(45, 25, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
+            Return False
+        End If
 
         '*********************** Update Card Prepaid into Window ***********************
         Call UpdatePrepaidCardInfoInTextBox()

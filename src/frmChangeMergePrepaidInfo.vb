@@ -114,6 +114,7 @@ Friend Class frmChangeMergePrepaidInfo
             Me.lblFooter.Text = ""
         Else
             Me.lblFooter.Text = POSLanguageFunction.GetLanguageText(63, 35, "!!ไม่สามารถติดต่อกับสำนักงานใหญ่ได้ !!")
+            xcmdSubmit.Enabled = False
             Return False
         End If
 
@@ -246,7 +247,10 @@ Friend Class frmChangeMergePrepaidInfo
         End If
 
         '1. Get current record snapshot first
-        GetPrepaidCardDataTableFromCardID(clsVariable, _prepaidInfo.CardID, _prepaidInfo.CardProductLevelID, _prepaidInfo, retrievePrepaidInfo, errMsg)
+        If GetPrepaidCardDataTableFromCardID(clsVariable, _prepaidInfo.CardID, _prepaidInfo.CardProductLevelID, _prepaidInfo, retrievePrepaidInfo, errMsg) = False Then
+            Call MessageDialog(errMsg, POSLanguageFunction.GetLanguageText(45, 25, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
+            Return False
+        End If
 
         ' The display is refreshed so the total is recomputed from the balance just reread, not
         ' the one shown when the dialog opened.
