@@ -111,8 +111,8 @@ Friend Class frmDisplayCompletePrepaidRefundDetail
                         Me.chkPrintVoidReceipt.Checked = False
                 End Select
 
-                picReprintTransaction.Visible = True
-                picVoidTransaction.Visible = False
+                picReprintTransaction.Visible = False
+                picVoidTransaction.Visible = True
         End Select
     End Sub
 
@@ -133,6 +133,8 @@ Friend Class frmDisplayCompletePrepaidRefundDetail
         lvwBillNumber.Items.Clear()
         ClearRefundDetailControl()
         If dtSearchRefundDetail.Rows.Count = 0 Then
+            xcmdSubmitVoidBill.Enabled = False
+            xcmdReprintBill.Enabled = False
             Exit Sub
         End If
         For i = 0 To dtSearchRefundDetail.Rows.Count - 1
@@ -249,7 +251,7 @@ Friend Class frmDisplayCompletePrepaidRefundDetail
         txtMemberCode.Text = dtRefundDetail.Rows(0)("MemberCode")
         ' First and last names are joined with two spaces.
         txtMemberName.Text = dtRefundDetail.Rows(0)("MemberFirstName") & "  " & dtRefundDetail.Rows(0)("MemberLastName")
-        txtCardNo.Text = dtRefundDetail.Rows(0)("CardNo")
+        txtCardNo.Text = dtRefundDetail.Rows(0)("CardNo").ToString()
         Dim refundHeader As String
         If IsDBNull(dtRefundDetail.Rows(0)("TransReceiptHeader")) = True Then
             dtRefundDetail.Rows(0)("TransReceiptHeader") = ""
