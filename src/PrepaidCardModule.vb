@@ -844,9 +844,11 @@ Module PrepaidCardModule
         If featureCount > 1 Then
             Dim frmOption As New frmManagePrepaidOption(clsVariable, hasPrepaid, hasRefund, hasValueDesign)
             frmOption.ShowDialog()
+            frmOption.Dispose()
         ElseIf hasPrepaid Then
             Dim frmInfo As New frmPrepaidInfo(clsVariable)
             frmInfo.ShowDialog()
+            frmInfo.Dispose()
         ElseIf hasValueDesign Then
             POSLink2OtherSystem.ValueDesign_CheckBalance()
         End If

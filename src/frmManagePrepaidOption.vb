@@ -46,6 +46,7 @@ Friend Class frmManagePrepaidOption
         Dim objFrom As New frmRefundPrepaidDetail(clsVariable, rObjAuthorize)
 
         objFrom.ShowDialog()
+        objFrom.Dispose()
 
 
     End Sub
@@ -53,6 +54,7 @@ Friend Class frmManagePrepaidOption
         Dim rObjFrom As New frmPrepaidInfo(clsVariable)
 
         rObjFrom.ShowDialog()
+        rObjFrom.Dispose()
     End Sub
     Private Sub xcmdCancel_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles xcmdCancel.Click
         Me.Close()
