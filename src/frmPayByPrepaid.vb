@@ -131,23 +131,22 @@ Friend Class frmPayByPrepaid
     ''' </summary>
     Private Function CheckValidPrepaidPayment() As Boolean
         Dim dclPayMoney As Decimal
+        ' This must run before the amount is read. It turns non-numeric text into "0" and caps the
+        ' amount to the bill.
+        CalculateTotalPayPriceInControl()
+        dclPayMoney = CDec(Me.txtPayAmount.Text)
+
         'Check ว่าจำนวนเงินที่จะจ่าย เกิน MaximumCanPayPrice หรือไม่
         If _dtPayType.Rows(_paymentIndex).Item("MaximumCanPayPrice") > 0 Then
-            dclPayMoney = CDec(Me.txtPayAmount.Text)
             If dclPayMoney > _dtPayType.Rows(_paymentIndex).Item("MaximumCanPayPrice") Then
                 MessageDialog(GetLanguageText(18, 51, "โปรแกรมอนุญาตให้จ่ายเงินชนิดนี้ได้ไม่เกิน") & " " & Format(_dtPayType.Rows(_paymentIndex).Item("MaximumCanPayPrice"), clsUtilData.StringFormat_Price), GetLanguageText(20, 20, "เกิดข้อผิดพลาด"), MessageBoxIcon.Exclamation)
                 Return False
             End If
         End If
-        ' This must run before the CInt check. It turns non-numeric text into "0" and caps the
-        ' amount to the bill.
-        CalculateTotalPayPriceInControl()
-
-        If CInt(txtPayAmount.Text) <= 0 Then
+        If dclPayMoney <= 0 Then
             txtPayAmount.SelectAll()
             Return False
         End If
-        dclPayMoney = CDec(txtPayAmount.Text)
 
         Dim fAmountAmountLeft As Decimal = currentPrepaidCardDetail.CurrentPrepaidAmount - dclPayMoney
         If fAmountAmountLeft < 0 Then
