@@ -155,7 +155,7 @@ Friend Class frmPayByRedeem
         If (dtRedeemPaymentSetting.Rows.Count = 0) Then
             POSFrontAuthorizeAndMessage.MessageDialog(FrontUtil.POSLanguageFunction.GetLanguageText(45, 42, "ไม่พบการตั้งค่าในการจ่ายเงินจากแต้มสะสม กรุณาตรวจสอบการตั้งค่าก่อน"), FrontUtil.POSLanguageFunction.GetLanguageText(45, 41, "ไม่พบการตั้งค่า"), MessageBoxIcon.Exclamation)
             Exit Sub
-        ElseIf ((dtRedeemPaymentSetting.Rows(0).Item("RedeemPoint") <= 0) And (dtRedeemPaymentSetting.Rows(0).Item("PerPaymentAmount") <= 0)) Then
+        ElseIf ((dtRedeemPaymentSetting.Rows(0).Item("RedeemPoint") <= 0) Or (dtRedeemPaymentSetting.Rows(0).Item("PerPaymentAmount") <= 0)) Then
             POSFrontAuthorizeAndMessage.MessageDialog(FrontUtil.POSLanguageFunction.GetLanguageText(45, 42, "ไม่พบการตั้งค่าในการจ่ายเงินจากแต้มสะสม กรุณาตรวจสอบการตั้งค่าก่อน"), FrontUtil.POSLanguageFunction.GetLanguageText(45, 41, "ไม่พบการตั้งค่า"), MessageBoxIcon.Exclamation)
             Exit Sub
         End If
@@ -381,11 +381,10 @@ Friend Class frmPayByRedeem
             Exit Sub
         End If
         ' The redemption is already saved when this runs. If sending fails,
-        ' Ponta_SendRedeemDetailToPontaSystem deletes it, and the local transaction object is
-        ' replaced so a retry starts with no member or amounts.
+        ' Ponta_SendRedeemDetailToPontaSystem deletes it. The local transaction object keeps the
+        ' member and amounts, and a retry saves it again under a new transaction ID.
         If FrontUtil.clsUtilData.POSThirdPartyRewardSystem = POSTypeClass.RewardPoint3rdParty.Ponta Then
             If Ponta_SendRedeemDetailToPontaSystem(clsVariable, _transDetail, currentRedeemTransaction.TransactionID, currentRedeemTransaction.ComputerID) = False Then
-                currentRedeemTransaction = New RedeemOrderTransaction_Data()
                 Exit Sub
             End If
         End If
@@ -431,6 +430,8 @@ Friend Class frmPayByRedeem
             ' reset, so the next attempt can take a new one.
             objMySQLTransaction.Rollback()
             POSManageTransaction.ResetReceiptNoInOrderTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, FrontUtil.clsUtilData.POSComputerID)
+            RewardRedeemModule.DeletePaymentByRedeem(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail, redeemTransID, redeemTransComID, FrontUtil.clsUtilData.POSStaffData.iStaffID, FrontUtil.clsUtilData.POSCurrentDate, FrontUtil.clsUtilData.POSComputerID, True)
+            POSFrontAuthorizeAndMessage.MessageDialog(ex.Message, "Error", MessageBoxIcon.Warning)
             Return False
         End Try
 
@@ -501,6 +502,10 @@ Friend Class frmPayByRedeem
         currentRedeemTransaction = New RedeemOrderTransaction_Data()
 
         Call Me.InitialRedeemPaymentSetting()
+        If currentRedeemTransaction.RedeemOrderList.Count = 0 Then
+            Me.Close()
+            Exit Sub
+        End If
         Call ClearRedeemMemberDetailControl()
 
         txtTarget = txtMemberCode
@@ -538,9 +543,11 @@ Friend Class frmPayByRedeem
             Dim valueReturned As Windows.Forms.DialogResult
             valueReturned = frmSearchMember.ShowDialog()
             If valueReturned = Windows.Forms.DialogResult.Cancel Then
+                frmSearchMember.Dispose()
                 Exit Sub
             End If
             objMemberInfo = frmSearchMember.xOutMemberInfo
+            frmSearchMember.Dispose()
             txtMemberName.Text = objMemberInfo.szMemberFullName
             txtMemberCode.Text = objMemberInfo.szMemberCode
             dtMemberDetail = POSMemberStaff.GetMemberDetail(clsVariable.POSDBUtil, clsVariable.POSConn, objMemberInfo.iMemberID)
@@ -552,10 +559,14 @@ Friend Class frmPayByRedeem
             Dim dServerDate As DateTime
             Dim strIPHQ As String = FrontObjLib.GetIPServerHQ(Me.clsVariable.POSConn, Me.clsVariable.POSDBUtil)
             frmSearchMember = New FormPermissionKeyMember(Me.clsVariable.POSConn, Me.clsVariable.POSDBUtil, FrontUtil.clsUtilData.POSShopID, FrontUtil.clsUtilData.POSComputerID, True, strIPHQ)
-            If frmSearchMember.ShowDialog <> DialogResult.OK Then Exit Sub
+            If frmSearchMember.ShowDialog <> DialogResult.OK Then
+                frmSearchMember.Dispose()
+                Exit Sub
+            End If
             iMemberID = frmSearchMember.xOutMemberInfo.iMemberID
             dServerDate = POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
             POSManageTransactionHistory.InsertManualKeyInputMemberHistory(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, iMemberID, frmSearchMember.iSearchStaffID, FrontUtil.clsUtilData.POSComputerID, dServerDate, FrontUtil.clsUtilData.POSShopID, EnumTypeOfAction.UpdateMemberInOrderTransaction, frmSearchMember.szSearchReason)
+            frmSearchMember.Dispose()
             dtMemberDetail = POSMemberStaff.GetMemberDetail(clsVariable.POSDBUtil, clsVariable.POSConn, iMemberID)
             InsertMemberDetail(dtMemberDetail)
         End If
@@ -891,10 +902,14 @@ Friend Class frmPayByRedeem
         Dim dServerDate As DateTime
         Dim strIPHQ As String = FrontObjLib.GetIPServerHQ(Me.clsVariable.POSConn, Me.clsVariable.POSDBUtil)
         frmSearchMember = New FormPermissionKeyMember(Me.clsVariable.POSConn, Me.clsVariable.POSDBUtil, FrontUtil.clsUtilData.POSShopID, FrontUtil.clsUtilData.POSComputerID, True, strIPHQ)
-        If frmSearchMember.ShowDialog <> DialogResult.OK Then Exit Sub
+        If frmSearchMember.ShowDialog <> DialogResult.OK Then
+            frmSearchMember.Dispose()
+            Exit Sub
+        End If
         iMemberID = frmSearchMember.xOutMemberInfo.iMemberID
         dServerDate = POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
         POSManageTransactionHistory.InsertManualKeyInputMemberHistory(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, iMemberID, frmSearchMember.iSearchStaffID, FrontUtil.clsUtilData.POSComputerID, dServerDate, FrontUtil.clsUtilData.POSShopID, EnumTypeOfAction.UpdateMemberInOrderTransaction, frmSearchMember.szSearchReason)
+        frmSearchMember.Dispose()
         dtMemberDetail = POSMemberStaff.GetMemberDetail(clsVariable.POSDBUtil, clsVariable.POSConn, iMemberID)
         InsertMemberDetail(dtMemberDetail)
     End Sub

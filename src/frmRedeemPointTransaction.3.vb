@@ -21,9 +21,11 @@ Partial Friend Class frmRedeemPointTransaction
             ' This branch stops only on Cancel. The locked branch stops on any result other than
             ' OK.
             If frmSearch.ShowDialog() = DialogResult.Cancel Then
+                frmSearch.Dispose()
                 Exit Sub
             End If
             memberInfo = frmSearch.xOutMemberInfo
+            frmSearch.Dispose()
             txtMemberName.Text = memberInfo.szMemberFullName
             txtMemberCode.Text = memberInfo.szMemberCode
             dtMemberDetail = POSMemberStaff.GetMemberDetail(clsVariable.POSDBUtil, clsVariable.POSConn, memberInfo.iMemberID)
@@ -39,6 +41,7 @@ Partial Friend Class frmRedeemPointTransaction
             Dim szIPServerHQ As String = FrontObjLib.GetIPServerHQ(clsVariable.POSConn, clsVariable.POSDBUtil)
             frmPermission = New FormPermissionKeyMember(clsVariable.POSConn, clsVariable.POSDBUtil, clsUtilData.POSShopID, clsUtilData.POSComputerID, True, szIPServerHQ)
             If frmPermission.ShowDialog() <> DialogResult.OK Then
+                frmPermission.Dispose()
                 Exit Sub
             End If
             intMemberID = frmPermission.xOutMemberInfo.iMemberID
@@ -46,6 +49,7 @@ Partial Friend Class frmRedeemPointTransaction
             dServerTime = POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
             POSManageTransactionHistory.InsertManualKeyInputMemberHistory(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, _
                         intMemberID, frmPermission.iSearchStaffID, clsUtilData.POSComputerID, dServerTime, clsUtilData.POSShopID, 42, frmPermission.szSearchReason)
+            frmPermission.Dispose()
             dtKeyMemberDetail = POSMemberStaff.GetMemberDetail(clsVariable.POSDBUtil, clsVariable.POSConn, intMemberID)
             InsertMemberDetail(dtKeyMemberDetail)
         End If

@@ -162,6 +162,15 @@ Public Class DialogTests
         Assert.Empty(errors)
         Assert.Equal("Redeem Point (10.00 pt. = 1.00)|Anna  Smith|500.00|100.00 pt.", seen)
         Assert.Empty(payments)
+        ' A setting with no money per step is refused with a message, and the dialog closes by itself.
+        db.Exec("UPDATE RedeemPointSetting SET PerPaymentAmount = 0")
+        OnForm("MessageForm", Sub(m)
+                                  seen = Text(m, "lblMessage")
+                                  UiDriver.Click(m, "btnOK")
+                              End Sub)
+        Assert.False(POSRewardAndRedeemPoint.PayByRedeemPoint(db.DbUtil, db.Conn, bill, payments, payTypes, 2, 250D, 0))
+        Assert.Empty(errors)
+        Assert.Equal("ไม่พบการตั้งค่าในการจ่ายเงินจากแต้มสะสม กรุณาตรวจสอบการตั้งค่าก่อน", seen)
     End Sub
 
     <Fact>
