@@ -169,9 +169,9 @@ Friend Class frmPayByRedeemOld
             ' needs at least one setting row.
             Return
         Else
-            ' The settings are rejected only when both RedeemPoint and PerPaymentAmount are zero
+            ' The settings are rejected when either RedeemPoint or PerPaymentAmount is zero
             ' or less.
-            If (dtRedeemPaymentSetting.Rows(0)("RedeemPoint") <= 0) And (dtRedeemPaymentSetting.Rows(0)("PerPaymentAmount") <= 0) Then
+            If (dtRedeemPaymentSetting.Rows(0)("RedeemPoint") <= 0) Or (dtRedeemPaymentSetting.Rows(0)("PerPaymentAmount") <= 0) Then
                 POSFrontAuthorizeAndMessage.MessageDialog(POSLanguageFunction.GetLanguageText(45, 42, "ไม่พบการตั้งค่าในการจ่ายเงินจากแต้มสะสม กรุณาตรวจสอบการตั้งค่าก่อน"), POSLanguageFunction.GetLanguageText(45, 41, "ไม่พบการตั้งค่า"), MessageBoxIcon.Exclamation)
                 Return
             End If
@@ -481,10 +481,12 @@ Friend Class frmPayByRedeemOld
 
         Dim FrmSearchMember As New FormSearchMember(clsVariable.POSConn, clsVariable.POSDBUtil, clsUtilData.POSShopID, False)
         If FrmSearchMember.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+            FrmSearchMember.Dispose()
             Return
         End If
 
         memberInfo = FrmSearchMember.xOutMemberInfo
+        FrmSearchMember.Dispose()
         txtMemberName.Text = memberInfo.szMemberFullName
         txtMemberCode.Text = memberInfo.szMemberCode
 
@@ -605,6 +607,7 @@ Friend Class frmPayByRedeemOld
     End Sub
 
     Private Sub cmdKeyPadOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadOk.Click
+        If Me.txtTarget Is Nothing Then Return
         Select Case UCase(Me.txtTarget.Name)
             Case UCase("txtPayAmount")
                 CalculateTotalRedeemPointFromInputTextBox(False)
@@ -614,10 +617,12 @@ Friend Class frmPayByRedeemOld
     End Sub
 
     Private Sub cmdKeyPadClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadClear.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.Text = ""
     End Sub
 
     Private Sub cmdKeyPadBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadBack.Click
+        If Me.txtTarget Is Nothing Then Return
         If Me.txtTarget.Text <> "" Then
             Me.txtTarget.Text = Mid(Me.txtTarget.Text, 1, Len(Me.txtTarget.Text) - 1)
         End If
@@ -625,42 +630,52 @@ Friend Class frmPayByRedeemOld
 
     Private Sub cmdKeyPadZero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadZero.Click
         ' The digit replaces the current selection, or is inserted at the caret.
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "0"
     End Sub
 
     Private Sub cmdKeyPadOne_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadOne.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "1"
     End Sub
 
     Private Sub cmdKeyPadTwo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadTwo.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "2"
     End Sub
 
     Private Sub cmdKeyPadThree_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadThree.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "3"
     End Sub
 
     Private Sub cmdKeyPadFour_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadFour.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "4"
     End Sub
 
     Private Sub cmdKeyPadFive_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadFive.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "5"
     End Sub
 
     Private Sub cmdKeyPadSix_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadSix.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "6"
     End Sub
 
     Private Sub cmdKeyPadSeven_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadSeven.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "7"
     End Sub
 
     Private Sub cmdKeyPadEight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadEight.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "8"
     End Sub
 
     Private Sub cmdKeyPadNine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKeyPadNine.Click
+        If Me.txtTarget Is Nothing Then Return
         Me.txtTarget.SelectedText = "9"
     End Sub
 
