@@ -55,8 +55,8 @@ Friend Class frmPrepaidInfo
                     bolZeroLenText = True
 
                 Case 1
-                    ' The start time is set only when the box goes from empty to non-empty, so
-                    ' later keystrokes never move it.
+                    ' The start time is set each time the box holds one character, also when it
+                    ' is cut back to one.
                     dInputStartTime = Now
                     bolZeroLenText = False
 
@@ -195,15 +195,16 @@ Friend Class frmPrepaidInfo
         End If
 
         'open form edit prepaid amount
-        Dim frmAdjust As New frmAdjustPrepaidAmount(clsVariable, StaffData.AuthorizeStaffID, _prepaidCardInfo)
-        frmAdjust.ShowDialog()
-        ' On cancel, the current card data and display stay as they were.
-        If frmAdjust.ClickCancel = True Then
-            Exit Sub
-        End If
-        ' The dialog returns the updated card data, which replaces the form's copy before it is
-        ' shown again.
-        _prepaidCardInfo = frmAdjust.PrepaidInfo
+        Using frmAdjust As New frmAdjustPrepaidAmount(clsVariable, StaffData.AuthorizeStaffID, _prepaidCardInfo)
+            frmAdjust.ShowDialog()
+            ' On cancel, the current card data and display stay as they were.
+            If frmAdjust.ClickCancel = True Then
+                Exit Sub
+            End If
+            ' The dialog returns the updated card data, which replaces the form's copy before it is
+            ' shown again.
+            _prepaidCardInfo = frmAdjust.PrepaidInfo
+        End Using
 
         InsertPrepaidInfoInControl()
     End Sub
@@ -222,14 +223,15 @@ Friend Class frmPrepaidInfo
         End If
 
         'open change/merge prepaid card info
-        Dim frmChangeMerge As New frmChangeMergePrepaidInfo(clsVariable, StaffData.AuthorizeStaffID, _prepaidCardInfo)
-        frmChangeMerge.ShowDialog()
-        If frmChangeMerge.ClickCancel = True Then
-            Exit Sub
-        End If
-        ' The result replaces the loaded card, and its card number is written back to the input
-        ' box.
-        _prepaidCardInfo = frmChangeMerge.ResultPrepaidInfo
+        Using frmChangeMerge As New frmChangeMergePrepaidInfo(clsVariable, StaffData.AuthorizeStaffID, _prepaidCardInfo)
+            frmChangeMerge.ShowDialog()
+            If frmChangeMerge.ClickCancel = True Then
+                Exit Sub
+            End If
+            ' The result replaces the loaded card, and its card number is written back to the input
+            ' box.
+            _prepaidCardInfo = frmChangeMerge.ResultPrepaidInfo
+        End Using
 
         InsertPrepaidInfoInControl()
     End Sub
