@@ -345,9 +345,9 @@ Partial Friend Class frmRefundPrepaidDetail
             POSFrontAuthorizeAndMessage.MessageDialog(POSLanguageFunction.GetLanguageText(77, 20, "กรุณาใส่จำนวนเงินที่ต้องการ refund"), POSLanguageFunction.GetLanguageText(45, 25, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Warning)
             Return False
         End If
-        ' CInt rounds to a whole number, so an amount of 0.5 or less counts as zero. It is
-        ' rejected here without any message, and focus stays in the amount box.
-        If CInt(txtRefundAmount.Text) <= 0 Then
+        ' An amount of zero or less is rejected here without any message, and focus stays in
+        ' the amount box.
+        If CDec(txtRefundAmount.Text) <= 0 Then
             txtRefundAmount.SelectAll()
             Return False
         End If
@@ -456,6 +456,8 @@ Partial Friend Class frmRefundPrepaidDetail
 
         '*** Update dtTopupPrepaidDetail
         dtTopupPrepaidDetail.Rows(selReceiptIndex).Item("AlreadyRefundAmount") = alreadyRefundAmount
+        _prepaidCardInfo.CurrentPrepaidAmount = afterRefundAmount
+        txtCurrentPrepaidAmount.Text = Format(_prepaidCardInfo.CurrentPrepaidAmount, clsUtilData.StringFormat_Price)
 
         '*** Clear topup detail data
         ClearTopupDetailControl()

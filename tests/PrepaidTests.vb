@@ -162,6 +162,8 @@ Public Class PrepaidTests
     <Fact>
     Public Sub RefundFromATopupReceiptIsCappedAtTheTopupPrintedAndReprinted()
         SeedTopupBill()
+        db.Exec("INSERT INTO PrepaidCardTopupDetail (TransactionID, ComputerID, CardID, CardProductLevelID, MemberID, ShopID, TopupDate, TotalTopupAmount) VALUES (51, 1, 1, 1, 7, 1, " & today & ", 200);" &
+                "INSERT INTO PrepaidCardHistory (HistoryID, HistoryComputerID, CardID, ProductLevelID, PrepaidType, Amount, PreviousAmount, PrepaidDate, ReceiptNumber, TransactionID, ComputerID) VALUES ('h51', 1, 1, 1, 1, 200, 600, " & today & ", 'TP002', 51, 1)")
         db.Exec("UPDATE ShopProperty SET RefundFromTopupReceiptFeature = 1")
         db.LoadSettings()
         Dim shown As New List(Of String)
@@ -182,6 +184,12 @@ Public Class PrepaidTests
                                                                                                                                       UiDriver.Click(d, "cmdClose")
                                                                                                                                   End Sub)
                                                                                   UiDriver.Click(r, "xcmdReprintRefund")
+                                                                                  ' A second refund, from the other receipt, starts from the balance the first one left.
+                                                                                  UiDriver.Find(Of ListView)(r, "lvwBillNumber").Items(1).Selected = True
+                                                                                  UiDriver.Click(r, "cmdSelectBill")
+                                                                                  KeyIn(r, "txtRefundAmount", "100", True)
+                                                                                  KeyIn(r, "txtRefundNote", "second card")
+                                                                                  UiDriver.Click(r, "xcmdRefundPrepaid")
                                                                                   UiDriver.Click(r, "xcmdClose")
                                                                               End Sub)
                                              UiDriver.Click(o, "xcmdRefundTopup")
@@ -196,7 +204,7 @@ Public Class PrepaidTests
         Assert.Equal({500D, 300D, 2D, CDec(Date.Today.Year), CDec(Date.Today.Month), 1D}, {CDec(refund("RefundAmount")), CDec(refund("AfterRefundAmount")),
                      CDec(refund("RefundStaffID")), CDec(refund("ReceiptYear")), CDec(refund("ReceiptMonth")), CDec(refund("ReceiptID"))})
         Assert.Equal(500D, CDec(db.Value("SELECT AlreadyRefundAmount FROM PrepaidCardTopupDetail WHERE TransactionID = 50")))
-        Assert.Equal(300D, Balance("1001"))
+        Assert.Equal(200D, Balance("1001"))
         Assert.Equal(refundNo, db.Value("SELECT ReceiptNumber FROM PrepaidCardHistory WHERE PrepaidType = 7 AND Amount = -500"))
         Dim printed As String = IO.File.ReadAllText(receiptFile)
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(printed, refundNo).Count)
