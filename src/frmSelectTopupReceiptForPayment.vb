@@ -178,7 +178,7 @@ Friend Class frmSelectTopupReceiptForPayment
         chdTopupDate.Text = FrontUtil.POSLanguageFunction.GetLanguageText(76, 2, "วันที่เติมเงิน")
         chdTopupAmount.Text = FrontUtil.POSLanguageFunction.GetLanguageText(76, 3, "จำนวนเงินที่เติม")
 
-        cmdSelectBill.Text = FrontUtil.POSLanguageFunction.GetLanguageText(23, 4, "เลือกใบเสร็จ")
+        cmdSelectBill.Text = FrontUtil.POSLanguageFunction.GetLanguageText(76, 4, "เลือกใบเสร็จ")
         cmdCancel.Text = FrontUtil.POSLanguageFunction.GetLanguageText(76, 5, "ยกเลิก")
 
         lblHeader.Text = FrontUtil.POSLanguageFunction.GetLanguageText(76, 6, "เลือกใบเสร็จจากการเติมเงิน")
