@@ -154,7 +154,7 @@ Friend Class frmTopupPrepaid
         End If
 
         ' Here the card's own expiry from head office replaces the date in item 0.
-        If _dtProductPrepaid.Rows(0)("ExpireDateAfterCreate") = 0 Then
+        If IsDBNull(_dtProductPrepaid.Rows(0)("ExpireDate")) AndAlso _dtProductPrepaid.Rows(0)("ExpireDateAfterCreate") = 0 Then
             prepaidCardFixExpireDate = _prepaidTopupInfo.CardInfo.CardExpireDate
 
             If prepaidCardFixExpireDate <> Nothing Then
@@ -317,6 +317,7 @@ Friend Class frmTopupPrepaid
             Case 2
                 mcdExpireDate.Visible = False
                 cboCardExpireDate.Items(0) = "-"
+                prepaidCardFixExpireDate = Nothing
                 ' Setting index 0 here re-enters this handler, and case 0 only hides the calendar.
                 cboCardExpireDate.SelectedIndex = 0
         End Select
