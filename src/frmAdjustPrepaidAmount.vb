@@ -633,7 +633,7 @@ Friend Class frmAdjustPrepaidAmount
         End If
 
         '****************** Check Prepaid Current Amount ******************
-        Dim typeIsPrepaid As Boolean                'ประเภท Product Card เป็น Prepaid Card หรือไม่
+        Dim canConnectToHQ As Boolean
 
         ' The card is read again before the final check. Both the window and the total below are
         ' rebuilt from _prepaidInfo, so the negative-balance test uses whatever balance this call
@@ -642,7 +642,7 @@ Friend Class frmAdjustPrepaidAmount
                                                _prepaidInfo.CardID, _
                                                _prepaidInfo.CardProductLevelID, _
                                                _prepaidInfo, _
-                                               typeIsPrepaid, _
+                                               canConnectToHQ, _
                                                errorMessage) = False Then
             POSFrontAuthorizeAndMessage.MessageDialog(errorMessage, GetLanguageText(45, 25, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
             Return False

@@ -226,7 +226,7 @@ Friend Class frmChangeMergePrepaidInfo
     End Sub
 
     Private Function CheckValidChangeOrMergePrepaid() As Boolean
-        Dim retrievePrepaidInfo As Boolean
+        Dim canConnectToHQ As Boolean
         Dim errMsg As String = ""
 
         Dim curPrepaidAmountAfterChange As Decimal
@@ -247,7 +247,7 @@ Friend Class frmChangeMergePrepaidInfo
         End If
 
         '1. Get current record snapshot first
-        If GetPrepaidCardDataTableFromCardID(clsVariable, _prepaidInfo.CardID, _prepaidInfo.CardProductLevelID, _prepaidInfo, retrievePrepaidInfo, errMsg) = False Then
+        If GetPrepaidCardDataTableFromCardID(clsVariable, _prepaidInfo.CardID, _prepaidInfo.CardProductLevelID, _prepaidInfo, canConnectToHQ, errMsg) = False Then
             Call MessageDialog(errMsg, POSLanguageFunction.GetLanguageText(45, 25, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
             Return False
         End If

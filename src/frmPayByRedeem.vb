@@ -496,7 +496,7 @@ Friend Class frmPayByRedeem
     ''' The redeem setting must load before the member is filled in, because InsertMemberDetail
     ''' computes from RedeemOrderList(0) and the amount-button table.
     ''' </summary>
-    Private Sub frmRedeemPointTransaction_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPayByRedeem_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         _clickCancel = True
         txtTotalPayPriceLeft.Text = Format(dclTotalHasToPay, FrontUtil.clsUtilData.StringFormat_Price)
         currentRedeemTransaction = New RedeemOrderTransaction_Data()

@@ -442,7 +442,7 @@ Friend Class frmPayByRedeemOld
         Me.Close()
     End Sub
 
-    Private Sub frmRedeemPointTransaction_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPayByRedeemOld_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Cancel is the default, and only a completed submit clears it.
         Me._clickCancel = True

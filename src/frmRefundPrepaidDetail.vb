@@ -167,7 +167,7 @@ Partial Friend Class frmRefundPrepaidDetail
     End Sub
 
     Private Sub SearchPrepaidCardInfo()
-        Dim isConnectionError As Boolean
+        Dim canConnectToHQ As Boolean
         Dim errMessage As String = ""
 
         If Trim(txtPrepaidCardNo.Text) = "" Then
@@ -182,12 +182,12 @@ Partial Friend Class frmRefundPrepaidDetail
         ClearPrepaidInfoControl()
         ClearTopupDetailControl()
         _prepaidCardInfo = New PrepaidCardAmount_Data
-        If PrepaidCardModule.SearchPrepaidCardDataTableFromCardNo(clsVariable, Trim(txtPrepaidCardNo.Text), _prepaidCardInfo, isConnectionError, errMessage) = False Then
+        If PrepaidCardModule.SearchPrepaidCardDataTableFromCardNo(clsVariable, Trim(txtPrepaidCardNo.Text), _prepaidCardInfo, canConnectToHQ, errMessage) = False Then
             If errMessage <> "" Then
                 POSFrontAuthorizeAndMessage.MessageDialog(errMessage, _
                                 POSLanguageFunction.GetLanguageText(45, 25, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Warning)
             End If
-            If isConnectionError Then
+            If canConnectToHQ Then
                 lblFooter.Text = ""
             Else
                 lblFooter.Text = POSLanguageFunction.GetLanguageText(63, 35, "!!ไม่สามารถติดต่อกับสำนักงานใหญ่ได้ !!")
