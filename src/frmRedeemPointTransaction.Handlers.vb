@@ -48,7 +48,7 @@ Partial Friend Class frmRedeemPointTransaction
             ' The history entry uses the time read through POSUtilSQL, not the local clock.
             dServerTime = POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
             POSManageTransactionHistory.InsertManualKeyInputMemberHistory(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, _
-                        intMemberID, frmPermission.iSearchStaffID, clsUtilData.POSComputerID, dServerTime, clsUtilData.POSShopID, 42, frmPermission.szSearchReason)
+                        intMemberID, frmPermission.iSearchStaffID, clsUtilData.POSComputerID, dServerTime, clsUtilData.POSShopID, EnumTypeOfAction.UpdateMemberInOrderTransaction, frmPermission.szSearchReason)
             frmPermission.Dispose()
             dtKeyMemberDetail = POSMemberStaff.GetMemberDetail(clsVariable.POSDBUtil, clsVariable.POSConn, intMemberID)
             InsertMemberDetail(dtKeyMemberDetail)
@@ -385,8 +385,8 @@ Partial Friend Class frmRedeemPointTransaction
         Dim FAuthorize As New Data_POSAuthorize
 
         ' Void gets an unfilled authorization object.
-        Dim x As New frmDisplayCompleteRedeemDetail(clsVariable, frmDisplayCompleteRedeemDetail.DisplayCompleteRedeemFor.ForVoid, FAuthorize)
-        x.ShowDialog()
+        Dim frmRedeemDetail As New frmDisplayCompleteRedeemDetail(clsVariable, frmDisplayCompleteRedeemDetail.DisplayCompleteRedeemFor.ForVoid, FAuthorize)
+        frmRedeemDetail.ShowDialog()
     End Sub
 
     Private Sub xcmdReprintRedeem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdReprintRedeem.Click
@@ -398,8 +398,8 @@ Partial Friend Class frmRedeemPointTransaction
         FAuthorize.AuthorizeStaffFirstName = clsUtilData.POSStaffData.szStaffFirstName
         FAuthorize.AuthorizeStaffLastName = clsUtilData.POSStaffData.szStaffLastName
 
-        Dim x As New frmDisplayCompleteRedeemDetail(clsVariable, frmDisplayCompleteRedeemDetail.DisplayCompleteRedeemFor.ForReprint, FAuthorize)
-        x.ShowDialog()
+        Dim frmRedeemDetail As New frmDisplayCompleteRedeemDetail(clsVariable, frmDisplayCompleteRedeemDetail.DisplayCompleteRedeemFor.ForReprint, FAuthorize)
+        frmRedeemDetail.ShowDialog()
     End Sub
 
 #End Region
