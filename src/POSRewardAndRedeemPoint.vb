@@ -976,7 +976,7 @@ Public Class POSRewardAndRedeemPoint
             If calculatePointPrice <= 0 Then Exit For
 
             'Get Total Unit Can Be Calculate By The Level
-            Dim totalUnit As Decimal = CLng(calculatePointPrice) \ CLng(rewardLevelDetail.CalculatePrice)
+            Dim totalUnit As Decimal = Math.Floor(calculatePointPrice / rewardLevelDetail.CalculatePrice)
             rewardLevelDetail.PriceForCalculatePoint = totalUnit * rewardLevelDetail.CalculatePrice
             rewardLevelDetail.CalculatePoint = totalUnit * rewardLevelDetail.PerPoint
             calculatePointPrice -= rewardLevelDetail.PriceForCalculatePoint
@@ -2159,6 +2159,7 @@ Public Class POSRewardAndRedeemPoint
                 For idx = 0 To dtHoldTransaction.Rows.Count - 1
                     If RewardRedeemModule.InsertVoidRewardPoint(dbUtil, conn, dbTrans, dtHoldTransaction.Rows(idx)("TransactionID"), dtHoldTransaction.Rows(idx)("ComputerID"), voidStaffID, cancelUpToDate, _
                                                                 updateDateTime, cancelFromComID, "", 1, totalCalculatePoint, dummyint) = enumPOSErrorCode.NotPass Then
+                        dbTrans.Rollback()
                         Return False
                     End If
 
@@ -2464,6 +2465,9 @@ Public Class POSRewardAndRedeemPoint
             resultText = POSLanguageFunction.GetLanguageText(17, 3, "จำนวนเงินในบัตรมี") & " " & Format(paymentAmount, clsUtilData.StringFormat_Price) & " " & POSLanguageFunction.GetLanguageText(17, 4, " ซึ่งไม่เพียงพอกับจำนวนเงินที่ต้องจ่าย")
             Return False
         End If
+        ' When more than one card may pay, this card pays no more than it holds and the rest is
+        ' left to the next payment.
+        If paymentAmount < totalPayPrice Then totalPayPrice = paymentAmount
 
         remainCardAmount = paymentAmount - totalPayPrice
 

@@ -851,6 +851,14 @@ Module PrepaidCardModule
             frmInfo.Dispose()
         ElseIf hasValueDesign Then
             POSLink2OtherSystem.ValueDesign_CheckBalance()
+        ElseIf hasRefund Then
+            ' The refund screen asks for the same approval as the option form's refund button.
+            Dim refundAuthorize As POSTypeClass.Data_POSAuthorize = POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.StaffAutorizeThisFunction(clsVariable.POSDBUtil, clsVariable.POSConn, POSStaffData.iStaffID, "RefundPrepaid", POSLanguageFunction.GetLanguageText(77, 25, "ไม่อนุญาตให้ทำการคืนเงิน prepaid จากการเติมเงินได้"), POSLanguageFunction.GetLanguageText(77, 25, "ไม่อนุญาตให้ทำการคืนเงิน prepaid จากการเติมเงินได้"), True, False, False, -1)
+            If refundAuthorize.AuthorizeStaffID <> -1 Then
+                Dim frmRefund As New frmRefundPrepaidDetail(clsVariable, refundAuthorize)
+                frmRefund.ShowDialog()
+                frmRefund.Dispose()
+            End If
         End If
 
     End Sub

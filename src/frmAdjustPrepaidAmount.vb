@@ -708,6 +708,12 @@ Friend Class frmAdjustPrepaidAmount
         ' or rolled back together. The transaction is opened at Serializable isolation before this
         ' block.
         Try
+            ' The balance is read again inside the transaction, so a change made at another
+            ' terminal since the check is kept: "adjust to" moves it to the total entered, add and
+            ' refund apply their change to it.
+            Dim storedAmount As Decimal = CDec(PrepaidCardSQL.GetPrepaidCardInfo(clsVariable.POSDBUtil, clsVariable.POSConn, myTrans, _prepaidInfo.CardID, _prepaidInfo.CardProductLevelID).Rows(0)("CurrentAmountMoney"))
+            If optAdjustToAmount.Checked Then adjustPrepaidAmount = prepaidTotalAmount - storedAmount Else prepaidTotalAmount = storedAmount + adjustPrepaidAmount
+            _prepaidInfo.CurrentPrepaidAmount = storedAmount
             ' Both writes get the same server time in dbTime. The history row receives the balance
             ' before the change together with the signed change.
             Call PrepaidCardSQL.InsertPrepaidHistoryIntoDatabase(clsVariable.POSDBUtil, _
@@ -753,8 +759,8 @@ Friend Class frmAdjustPrepaidAmount
             errorMessage = "Error When Adjust Prepaid Amount : " & ex.ToString
             Call InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, errorMessage)
 
-            ' On failure the form stays open, ClickCancel stays True and _prepaidInfo keeps its
-            ' balance.
+            ' On failure the form stays open, ClickCancel stays True and _prepaidInfo keeps the
+            ' balance read last.
             Exit Sub
         End Try
 

@@ -162,10 +162,12 @@ Friend Class frmDisplayCompleteRedeemDetail
         clsVariable.POSDBUtil, clsVariable.POSConn _
         , dtpBillStartDate.Value, dtpBillEndDate.Value _
         , False, POSShopID, recepitFeature2Nations)
-        ' Both lists are cleared before the empty-result exit, so an empty search never leaves an
-        ' old bill on screen.
+        ' Both lists are cleared and void and reprint disabled before the empty-result exit, so an
+        ' empty search never leaves an old bill on screen or to act on.
         lvwBillNumber.Items.Clear()
         ClearTransactionControl()
+        xcmdSubmitVoidBill.Enabled = False
+        xcmdReprintBill.Enabled = False
 
         If dtSearchTransaction.Rows.Count = 0 Then
             Exit Sub
@@ -201,8 +203,6 @@ Friend Class frmDisplayCompleteRedeemDetail
         Next
 
         ' After every search, void and reprint stay disabled until a bill is selected again.
-        xcmdSubmitVoidBill.Enabled = False
-        xcmdReprintBill.Enabled = False
         cmdSelectBill.Enabled = True
     End Sub
     Private Sub InsertRedeemDataIntoBillNumberListview(ByVal receiptNo As String, ByVal memberName As String, ByVal totalpoint As String, _

@@ -200,6 +200,10 @@ Friend Class frmPayByPrepaid
         ' isolation.
         Dim trans As MySql.Data.MySqlClient.MySqlTransaction = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Try
+            ' The balance is read again inside the transaction, so a change made at another
+            ' terminal since the card was looked up is not overwritten.
+            currentPrepaidCardDetail.CurrentPrepaidAmount = CDec(GetPrepaidCardInfo(clsVariable.POSDBUtil, clsVariable.POSConn, trans, currentPrepaidCardDetail.CardID, currentPrepaidCardDetail.CardProductLevelID).Rows(0)("CurrentAmountMoney"))
+            fPrepaidAmountLeft = currentPrepaidCardDetail.CurrentPrepaidAmount - fPayMoney
             ' History stores the deduction as a negative amount together with the balance before
             ' this payment.
             InsertPrepaidHistoryIntoDatabase(clsVariable.POSDBUtil, clsVariable.POSConn, _

@@ -322,9 +322,8 @@ Friend Class frmPayByRedeem
             If POSFrontAuthorizeAndMessage.ConfirmDialog(FrontUtil.POSLanguageFunction.GetLanguageText(45, 47, "จำนวนเงินที่จ่ายจากแต้มสะสมมีค่ามากกว่าจำนวนเงินที่ต้องจ่ายของใบเสร็จ คุณยังต้องการจ่ายด้วยเงินจำนวนนี้หรือไม่"), FrontUtil.POSLanguageFunction.GetLanguageText(45, 48, "ยืนยันการจ่ายเงิน")) = Windows.Forms.DialogResult.No Then Return False
             ' Recomputes points as the number of whole units that cover the bill, rounded up.
             ' Example: bill 250, PointPerPaymentAmount 100, PointPerUnit 10: 250 \ 100 = 2,
-            ' remainder 50 so 3 units, 30 points, paying 300. CLng rounds the bill to a whole
-            ' number before dividing, but the Mod test still sees the fraction.
-            redeemPointThatUserInput = CDec(CLng(dclTotalHasToPay) \ CLng(redeemOrderDetail.PointPerPaymentAmount))
+            ' remainder 50 so 3 units, 30 points, paying 300.
+            redeemPointThatUserInput = Math.Floor(dclTotalHasToPay / redeemOrderDetail.PointPerPaymentAmount)
             If (dclTotalHasToPay Mod redeemOrderDetail.PointPerPaymentAmount) <> Nothing Then redeemPointThatUserInput += 1
 
             redeemOrderDetail.Amount = redeemPointThatUserInput * redeemOrderDetail.PointPerUnit
@@ -855,7 +854,7 @@ Friend Class frmPayByRedeem
         ' A zero rate is stored as 1 in the detail so the division below cannot divide by zero.
         ' This changes the rate later calculations use.
         If (redeemOrderDetail.PointPerPaymentAmount = Nothing) Then redeemOrderDetail.PointPerPaymentAmount = 1
-        totalRedeemPoint = ((CLng(dclTotalHasToPay) \ CLng(redeemOrderDetail.PointPerPaymentAmount)) * redeemOrderDetail.PointPerUnit)
+        totalRedeemPoint = (Math.Floor(dclTotalHasToPay / redeemOrderDetail.PointPerPaymentAmount) * redeemOrderDetail.PointPerUnit)
 
         If dtRedeemPaymentSetting.Columns.Contains("AllowRedeemAmountMorethanPaymentAmount") Then
             Dim AllowRedeemAmountMorethanPaymentAmountValue As Object = dtRedeemPaymentSetting.Rows(0).Item("AllowRedeemAmountMorethanPaymentAmount")

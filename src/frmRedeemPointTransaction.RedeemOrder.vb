@@ -421,19 +421,18 @@ Partial Friend Class frmRedeemPointTransaction
             statusID = 2
             Dim listOfRedeemTrans As List(Of RedeemOrderTransaction_Data) = ConvertCurrentRedeemToListOfRedeemTransactionForDiscountFromRedeem()
 
+            ' Each line is saved in its own transaction, and its vouchers go on the list once it is
+            ' saved. When a later line fails, the lines saved before it are handed back and the
+            ' dialog closes, so a second submit cannot save them again.
+            _redeemCouponVoucherList.Clear()
             For Each aRD As RedeemOrderTransaction_Data In listOfRedeemTrans
                 If Not RewardRedeemModule.AddRedeemTransactionToDB(clsVariable, aRD, Trim(txtRedeemNote.Text), statusID, True, dtmAddTransaction, messageError) Then
 
                     POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(messageError, "Error", MessageBoxIcon.Exclamation)
-                    Exit Sub
+                    If _redeemCouponVoucherList.Count = 0 Then Exit Sub
+                    Exit For
 
                 End If
-            Next
-
-            ' The list is rebuilt only after every line has been saved, so a failed save leaves it
-            ' empty or unchanged.
-            _redeemCouponVoucherList.Clear()
-            For Each aRD As RedeemOrderTransaction_Data In listOfRedeemTrans
                 For Each rdOrderDetal As RedeemOrderDetail_Data In aRD.RedeemOrderList
                     _redeemCouponVoucherList.Add(POSTypeClass.NextReceiptCouponVoucher_Data.NewNextReceiptCouponVoucher(rdOrderDetal.VoucherTypeID, rdOrderDetal.CreateVoucherNo, rdOrderDetal.TypeID, rdOrderDetal.VoucherExpireDate))
                 Next

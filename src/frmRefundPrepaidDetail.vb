@@ -393,6 +393,10 @@ Partial Friend Class frmRefundPrepaidDetail
         ' none do.
         transaction = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Try
+            ' The balance is read again inside the transaction, so a change made at another
+            ' terminal since the card was looked up is not overwritten.
+            _prepaidCardInfo.CurrentPrepaidAmount = CDec(PrepaidCardSQL.GetPrepaidCardInfo(clsVariable.POSDBUtil, clsVariable.POSConn, transaction, _prepaidCardInfo.CardID, _prepaidCardInfo.CardProductLevelID).Rows(0)("CurrentAmountMoney"))
+            afterRefundAmount = _prepaidCardInfo.CurrentPrepaidAmount - refundAmount
             computerID = clsUtilData.POSComputerID
             refundReceiptID = PrepaidCardSQL.GetNewRefundID(clsVariable.POSDBUtil, clsVariable.POSConn, transaction, computerID)
 
@@ -529,8 +533,8 @@ Partial Friend Class frmRefundPrepaidDetail
         txtTarget.SelectedText = "9"
     End Sub
 
-    Private Sub xcmdVoidRedeem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdVoidRefund.Click
-        Dim frm As New frmDisplayCompleteRedeemDetail(clsVariable, frmDisplayCompleteRedeemDetail.DisplayCompleteRedeemFor.ForVoid, _refundAuthorize)
+    Private Sub xcmdVoidRefund_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdVoidRefund.Click
+        Dim frm As New frmDisplayCompletePrepaidRefundDetail(clsVariable, frmDisplayCompletePrepaidRefundDetail.DisplayCompleteRefundFor.ForVoid, _refundAuthorize)
         frm.ShowDialog()
     End Sub
 

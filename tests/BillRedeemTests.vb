@@ -142,6 +142,29 @@ Public Class BillRedeemTests
         Dim result As String = Nothing
         InHostTransaction(Sub(tr) Assert.True(POSRewardAndRedeemPoint.FinalizeDiscountFromRedeemPoint(db.DbUtil, db.Conn, tr, moved, 1, "NOW()", result)))
         Assert.Equal("8:2", Status("IsForPayment = 2"))
+
+        ' Two voucher lines, and the database refuses the second: the first stays saved and comes back.
+        db.Exec("INSERT INTO VoucherDetail (VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon) VALUES (6, 5, 'Gift voucher', 'GV', 1);" &
+                "INSERT INTO RedeemPointSetting (RedeemID, RedeemTypeID, RedeemName, CouponVoucherTypeID, RedeemFromDate, RedeemPoint) VALUES (3, 2, 'Welcome voucher', 6, '2000-01-01', 200);" &
+                "INSERT INTO RedeemPointShopLink (RedeemID, ShopID) VALUES (3, 1)")
+        db.Exec("CREATE TRIGGER RefuseGiftVoucher BEFORE INSERT ON RedeemPointOrderDetail FOR EACH ROW IF NEW.VoucherTypeID = 6 THEN SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'disk full'; END IF")
+        AnswerMessages(1)
+        Cashier("frmRedeemPointTransaction", Sub(f)
+                                                 Type(f, "txtMemberCode", "M001")
+                                                 UiDriver.Click(f, "cmdKeyPadOk")
+                                                 For Each scheme As String In {"cmdRedeemName1", "cmdRedeemName2"}
+                                                     UiDriver.Click(f, scheme)
+                                                     UiDriver.Click(f, "cmdRedeemProduct1")
+                                                 Next
+                                                 UiDriver.Click(f, "xcmdSubmitRedeemPoint")
+                                                 UiDriver.Click(f, "xcmdClose")
+                                             End Sub)
+        memberID = 0
+        vouchers = POSRewardAndRedeemPoint.RedeemPointDiscountInTransaction(db.DbUtil, db.Conn, NewBill(9), memberID)
+        Assert.Contains("disk full", Assert.Single(messages))
+        Assert.Equal(5, vouchers.Single().VoucherTypeID)
+        Assert.Equal(1, memberID)
+        Assert.Equal(400D, Points(1))
     End Sub
 
     <Fact>
@@ -292,8 +315,8 @@ Public Class BillRedeemTests
                                       UiDriver.Click(f, "xcmdRedeemPayment2")
                                       UiDriver.Click(f, "xcmdSubmitPayment")
                                   End Sub)
-        Assert.True(POSRewardAndRedeemPoint.PayByRedeemPoint(db.DbUtil, db.Conn, NewBill(7), list, PayTypes(), 2, 25.4D, 1, "", payPrice, index))
-        Assert.Equal({25.4D, 25.4D, 260D}, {payPrice, list(index).PayPrice, list(index).RedeemPoint})
+        Assert.True(POSRewardAndRedeemPoint.PayByRedeemPoint(db.DbUtil, db.Conn, NewBill(7), list, PayTypes(), 2, 25.6D, 1, "", payPrice, index))
+        Assert.Equal({25.6D, 25.6D, 260D}, {payPrice, list(index).PayPrice, list(index).RedeemPoint})
         Assert.Equal(740D, Points(1))
 
         db.Exec("UPDATE RedeemPointSetting SET AllowRedeemAmountMorethanPaymentAmount = 0 WHERE RedeemID = 2")

@@ -59,6 +59,11 @@ Public Class DialogTests
                                       UiDriver.Click(m, "btnNo")
                                   End Sub)
             UiDriver.Click(f, actionButton)
+        Else
+            ' A search that then finds no bill leaves nothing to reprint.
+            UiDriver.Find(Of DateTimePicker)(f, "dtpBillStartDate").Value = Date.Today.AddDays(1)
+            UiDriver.Click(f, "cmdSearchBill")
+            seen.Add("reprint " & UiDriver.Find(Of Control)(f, "xcmdReprintBill").Enabled)
         End If
         UiDriver.Click(f, "cmdClose")
     End Sub
@@ -107,7 +112,7 @@ Public Class DialogTests
         Assert.Empty(POSRewardAndRedeemPoint.RedeemPointDiscountInTransaction(db.DbUtil, db.Conn, bill, memberID))
         Assert.Empty(errors)
         Assert.Equal({"Anna  Smith|500.00|Gifts|Coffee Mug|400.00", "0|500.00",
-                      "RD240500003|Anna Smith|Coffee Mug", "RD240500003|Anna Smith|Coffee Mug",
+                      "RD240500003|Anna Smith|Coffee Mug", "reprint False", "RD240500003|Anna Smith|Coffee Mug",
                       "Anna  Smith|Discount|คูปอง - Coupon 50|False"}, seen)
         Assert.Equal(7, memberID)
         Assert.Equal(1, CInt(db.Value("SELECT COUNT(*) FROM RedeemPointOrderTransaction WHERE TransactionStatusID = 2")))
@@ -275,9 +280,19 @@ Public Class DialogTests
         FrontUtil.clsUtilData.SetStaffDetail(db.DbUtil, db.Conn, 2)
         OnForm("frmPrepaidInfo", showCard)
         POSRewardAndRedeemPoint.Prepaid_ManagePrepaidInfo(db.DbUtil, db.Conn)
+        ' With only the refund feature on, the refund screen opens at once after authorisation.
+        db.Exec("UPDATE ShopProperty SET RefundFromTopupReceiptFeature = 1, HasPrepaidCardFeature = 0")
+        db.LoadSettings()
+        FrontUtil.clsUtilData.SetStaffDetail(db.DbUtil, db.Conn, 2)
+        AuthoriseAsStaff1()
+        OnForm("frmRefundPrepaidDetail", Sub(r)
+                                             seen.Add(r.Name)
+                                             UiDriver.Click(r, "xcmdClose")
+                                         End Sub)
+        POSRewardAndRedeemPoint.Prepaid_ManagePrepaidInfo(db.DbUtil, db.Conn)
         Assert.Empty(errors)
         Dim card As String() = {"Anna  Smith|1,000.00", "C001|1,000.00", "C001|1,000.00"}
-        Assert.Equal(card.Concat({"TP0001|500.00|500.00", "C001|TP240600012|500.00|100.00"}).Concat(card), seen)
+        Assert.Equal(card.Concat({"TP0001|500.00|500.00", "C001|TP240600012|500.00|100.00"}).Concat(card).Concat({"frmRefundPrepaidDetail"}), seen)
     End Sub
 
     <Fact>

@@ -189,6 +189,7 @@ Public Class PrepaidTests
                                                                                   UiDriver.Click(r, "cmdSelectBill")
                                                                                   KeyIn(r, "txtRefundAmount", "100", True)
                                                                                   KeyIn(r, "txtRefundNote", "second card")
+                                                                                  db.Exec("UPDATE PrepaidCardInfo SET CurrentAmountMoney = CurrentAmountMoney - 50 WHERE CardID = 1") ' another till's payment
                                                                                   UiDriver.Click(r, "xcmdRefundPrepaid")
                                                                                   UiDriver.Click(r, "xcmdClose")
                                                                               End Sub)
@@ -204,7 +205,7 @@ Public Class PrepaidTests
         Assert.Equal({500D, 300D, 2D, CDec(Date.Today.Year), CDec(Date.Today.Month), 1D}, {CDec(refund("RefundAmount")), CDec(refund("AfterRefundAmount")),
                      CDec(refund("RefundStaffID")), CDec(refund("ReceiptYear")), CDec(refund("ReceiptMonth")), CDec(refund("ReceiptID"))})
         Assert.Equal(500D, CDec(db.Value("SELECT AlreadyRefundAmount FROM PrepaidCardTopupDetail WHERE TransactionID = 50")))
-        Assert.Equal(200D, Balance("1001"))
+        Assert.Equal(150D, Balance("1001"))
         Assert.Equal(refundNo, db.Value("SELECT ReceiptNumber FROM PrepaidCardHistory WHERE PrepaidType = 7 AND Amount = -500"))
         Dim printed As String = IO.File.ReadAllText(receiptFile)
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(printed, refundNo).Count)
@@ -276,6 +277,7 @@ Public Class PrepaidTests
                                       KeyIn(f, "txtPrepaidCardNo", "1001", True)
                                       shown.Add(TextOf(f, "txtPayAmount"))
                                       shown.Add(TextOf(f, "txtPrepaidAmountLeft"))
+                                      db.Exec("UPDATE PrepaidCardInfo SET CurrentAmountMoney = 750 WHERE CardID = 1") ' another till takes 50 meanwhile
                                       UiDriver.Click(f, "xcmdSubmitPayment")
                                   End Sub)
         Dim payPrice As Decimal, index As Integer
@@ -283,10 +285,10 @@ Public Class PrepaidTests
 
         Assert.Equal({"300.00", "500.00"}, shown)
         Dim line As PaymentDetail_Data = payments(index)
-        Assert.Equal({9D, 300D, 1D, 1D, 500D}, {CDec(line.PayTypeID), line.PayPrice, CDec(line.CardID), CDec(line.EDCPayDetailID), line.CardCurrentAmountMoney})
+        Assert.Equal({9D, 300D, 1D, 1D, 450D}, {CDec(line.PayTypeID), line.PayPrice, CDec(line.CardID), CDec(line.EDCPayDetailID), line.CardCurrentAmountMoney})
         Assert.Equal(300D, payPrice)
-        Assert.Equal(500D, Balance("1001"))
-        Assert.Equal("TP001", db.Value("SELECT PrepaidComment FROM PrepaidCardHistory WHERE TransactionID = 70 AND PrepaidType = 2 AND Amount = -300 AND PreviousAmount = 800"))
+        Assert.Equal(450D, Balance("1001"))
+        Assert.Equal("TP001", db.Value("SELECT PrepaidComment FROM PrepaidCardHistory WHERE TransactionID = 70 AND PrepaidType = 2 AND Amount = -300 AND PreviousAmount = 750"))
         Assert.True(POSRewardAndRedeemPoint.Prepaid_CheckCanPayTransaction(db.DbUtil, db.Conn, trans))
 
         Dim result As String = ""
@@ -296,10 +298,10 @@ Public Class PrepaidTests
         End Using
         Assert.Equal("INV00070/2", db.Value("SELECT CONCAT(ReceiptNumber, '/', StaffID) FROM PrepaidCardHistory WHERE TransactionID = 70"))
         Dim printRows As DataTable = POSRewardAndRedeemPoint.Prepaid_CardHistoryForPrintReceipt(db.DbUtil, db.Conn, 70, 1, False)
-        Assert.Equal({"1001", "-300.0000", "500.0000"}, {CStr(printRows.Rows(0)("CardNo")), CStr(printRows.Rows(0)("Amount")), CStr(printRows.Rows(0)("CurrentAmountMoney"))})
+        Assert.Equal({"1001", "-300.0000", "450.0000"}, {CStr(printRows.Rows(0)("CardNo")), CStr(printRows.Rows(0)("Amount")), CStr(printRows.Rows(0)("CurrentAmountMoney"))})
 
         Assert.True(POSRewardAndRedeemPoint.Prepaid_DeletePaymentByPrepaidFromList(db.DbUtil, db.Conn, trans, 1, 1, line.EDCPayDetailID, 2, Date.Today, 1))
-        Assert.Equal(800D, Balance("1001"))
+        Assert.Equal(750D, Balance("1001"))
         Assert.Equal("4:300.0000,6:-300.0000", db.Value("SELECT GROUP_CONCAT(PrepaidType, ':', Amount ORDER BY PrepaidType) FROM PrepaidCardHistory WHERE TransactionID = 70"))
         Assert.Equal(1, POSRewardAndRedeemPoint.Prepaid_GetPrepaidForThisMember(db.DbUtil, db.Conn, 7).Rows.Count)
     End Sub
@@ -416,6 +418,11 @@ Public Class PrepaidTests
         Assert.Equal({9D, 120D, 1D, 380D}, {CDec(line.PayTypeID), line.PayPrice, CDec(line.CardID), line.CardCurrentAmountMoney})
         Assert.Equal("1001", line.CreditCardNumber)
         Assert.Equal({500D, 380D}, {previous, current})
+
+        ' When other cards may pay too, a bill above the balance takes what the card holds.
+        Assert.True(POSRewardAndRedeemPoint.Prepaid_PayByPreapaidForKDSTransaction(db.DbUtil, db.Conn, Bill(92, 700D, 7), db.Table("SELECT * FROM PayType WHERE PayTypeID = 9"), 7, False, previous, current, payments, result))
+        Assert.Equal({500D, 0D}, {Assert.Single(payments).PayPrice, payments(0).CardCurrentAmountMoney})
+        Assert.Equal({500D, 0D}, {previous, current})
     End Sub
 
     <Fact>

@@ -334,6 +334,7 @@ Public Class RewardPointTests
         Assert.Equal(6D, Earn(1, 1, 101, 1, 3, 90, 90))
         Assert.Equal(0D, Earn(2, 1, 102, 1, 1, 120, 120))    ' below the starting price
         Assert.Equal(1D, Earn(3, 1, 102, 1, 1, 160, 160))
+        Assert.Equal(1D, Earn(8, 1, 102, 1, 1, 199.6D, 199.6D))  ' one whole step of 100, not two
         Assert.Equal(2D, Earn(4, 1, 103, 1, 1, 30, 30))      ' 1.5 rounded up
         Assert.Equal(1D, Earn(5, 1, 104, 1, 1, 30, 30))      ' 1.5 cut
         ' Levels, highest first, each taking what it can: 200 gives 5, the 30 left gives 3.
